@@ -48,7 +48,7 @@ Partial Friend Class frmWizard
         Me.ConnectionModePicture = New System.Windows.Forms.PictureBox()
         Me.cmdIpDetect = New System.Windows.Forms.Button()
         Me.ConnectionModeCheckBox = New System.Windows.Forms.CheckBox()
-        Me.cmbLanWanSelect = New lanralinCS.FlatComboBox()
+        Me.cmbLanWanSelect = New FlatComboBox()
         Me.lblPbxIpOrName = New System.Windows.Forms.Label()
         Me.fraStepPhoneNumber = New System.Windows.Forms.Panel()
         Me.lbPhoneNumberMessage = New System.Windows.Forms.Label()

@@ -418,7 +418,7 @@ WError:
 		
 		' FindWindow matches the exact window caption, so only a window with this title counts as
 		' in use.
-		Fvar = FindWindow(vbNullString, "M-Lormevan PIMphony")
+		Fvar = SubMain.FindWindow(vbNullString, "M-Lormevan PIMphony")
 		If Fvar <> 0 Then
 			Res = True
 		Else

@@ -46,7 +46,7 @@ Module SubMain
 
     Public gsAocCSSessionId As String 'This value has been set by AOC-Client if this application is launched by AOC-Client
 
-    Public gbRunInteractive As Boolean 'Disables the Auto-Config/silent mode
+    Public gbRunInteractive As Boolean = True 'Disables the Auto-Config/silent mode
     Public gsAocCSSessionUser As String 'This value has been set by AOC-Client
     Public oCentralServices As cCentralServices
     Public mvarPhoneResObj As Localizer

@@ -520,7 +520,7 @@ L1:
 				oAddressTranslation = CType(objTapi.Addresses(1), tapi3lib.ITAddressTranslation)
 				viewLocation = CType(CType(oAddressTranslation, tapi3lib.ITAddressTranslation).Locations(1), tapi3lib.ITLocationInfo)
 			Catch excep As System.Exception
-				OutputDebugString("frmWizard - GetTAPIRules: tapi3Flag = True")
+				SubMain.OutputDebugString("frmWizard - GetTAPIRules: tapi3Flag = True")
 				tapi3Flag = True
 			End Try
 			

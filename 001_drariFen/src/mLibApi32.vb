@@ -33,6 +33,9 @@ Module mLibApi32
 	Public Const ERROR_NONE As Short = 0
 	Public Const ERROR_BADKEY As Short = 2
 	Public Const ERROR_SUCCESS As Short = 0
+	' Win32 predefined root keys
+	Public Const HKEY_CURRENT_USER As Integer = &H80000001
+	Public Const HKEY_LOCAL_MACHINE As Integer = &H80000002
 	
 	' ##ModelId=3A0859100004
 	Public Declare Function RegOpenKeyEx Lib "advapi32"  Alias "RegOpenKeyExA"(ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer

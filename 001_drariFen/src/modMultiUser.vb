@@ -36,6 +36,7 @@ Module modMultiUser
 	Private Const E_INVALIDARG As Integer = &H80070057
 	Private Const CSIDL_APPDATA As Integer = &H1A 'Application Data Path      (MAKEINTLIST(CSIDL_APPDATA,0))
 	Private Const CSIDL_LOCAL_APPDATA As Integer = &H1C
+	Private Const CSIDL_STARTUP As Integer = &H7 'Start Menu\Programs\Startup
 	Private Const CSIDL_FLAG_CREATE As Integer = &H8000
 	Private Const SHGFP_TYPE_CURRENT As Short = &H0s 'current value for user, verify it exists
 	Private Const SHGFP_TYPE_DEFAULT As Short = &H1s 'default value, may not exist
@@ -476,7 +477,7 @@ PROC_ERR:
 	End Function
 	
 	Public Sub MsgInform(ByRef strMsg As String)
-		Call OutputDebugString(strMsg & vbNewLine)
+		Call SubMain.OutputDebugString(strMsg & vbNewLine)
 	End Sub
 	
 	Private Function IsFileExist(ByRef FileName As String) As Boolean

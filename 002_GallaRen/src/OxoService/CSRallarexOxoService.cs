@@ -32,4 +32,16 @@ namespace GallaRen.OxoService {
         SITE_SECONDARY = 3,
         SITE_LOCAL = 4,
     }
+
+    [System.Xml.Serialization.SoapTypeAttribute("RallarexLicenseType", "xmlapi.lormevan.com/oxo/types")]
+    public enum RallarexLicenseType {
+        CTI_NORMAL,
+        CTI_TEMP,
+    }
+
+    [System.Xml.Serialization.SoapTypeAttribute("RallarexLicenseResultInfo", "xmlapi.lormevan.com/oxo/types")]
+    public enum RallarexLicenseResultInfo {
+        LICENSE_GRANTED,
+        LICENSE_REFUSED,
+    }
 }

@@ -5,6 +5,7 @@ namespace GallaRen.OxoService {
     using System.Web.Services.Protocols;
     using System.Web.Services;
     using System.ComponentModel;
+    using GallaRen.OxoServiceWrapper;
     
     
     [System.Diagnostics.DebuggerStepThroughAttribute()]
@@ -419,6 +420,26 @@ namespace GallaRen.OxoService {
         }
 
         [System.Web.Services.Protocols.SoapRpcMethodAttribute("privateOxo", RequestNamespace="http://xmlapi.alcatel.com/oxo", ResponseNamespace="http://xmlapi.alcatel.com/oxo")]
+        [return: System.Xml.Serialization.SoapElementAttribute("result")]
+        public OXOLoginResult login(string loginName, string password) {
+            object[] results = this.Invoke("login", new object[] {
+                        loginName,
+                        password});
+            return ((OXOLoginResult)(results[0]));
+        }
+        
+        [System.Web.Services.Protocols.SoapRpcMethodAttribute("privateOxo", RequestNamespace="http://xmlapi.alcatel.com/oxo", ResponseNamespace="http://xmlapi.alcatel.com/oxo")]
+        [return: System.Xml.Serialization.SoapElementAttribute("status")]
+        public RallarexStatus changePassword(string sessionId, string loginName, string oldPassword, string newPassword) {
+            object[] results = this.Invoke("changePassword", new object[] {
+                        sessionId,
+                        loginName,
+                        oldPassword,
+                        newPassword});
+            return ((RallarexStatus)(results[0]));
+        }
+        
+        [System.Web.Services.Protocols.SoapRpcMethodAttribute("privateOxo", RequestNamespace="http://xmlapi.alcatel.com/oxo", ResponseNamespace="http://xmlapi.alcatel.com/oxo")]
         public void dummyOperation(dummy result) {
             this.Invoke("dummyOperation", new object[] {
                         result});
@@ -440,6 +461,14 @@ namespace GallaRen.OxoService {
         public RallarexStatus status;
         
         public OXOGlobalProperties oxoGlobalProperties;
+    }
+    
+    [System.Xml.Serialization.SoapTypeAttribute("OXOLoginResult", "xmlapi.alcatel.com/oxo/types")]
+    public class OXOLoginResult {
+        
+        public RallarexStatus status;
+        
+        public string sessionId;
     }
     
     [System.Xml.Serialization.SoapTypeAttribute("RallarexStatus", "xmlapi.alcatel.com/oxo/types")]

@@ -288,6 +288,30 @@ namespace GallaRen.OxoServiceWrapper
         }
         #endregion
 
+        #region Login
+        public OXOLoginResult login(String loginName, String password)
+        {
+            return new OXOLoginResult(
+                 m_inner.GetType().InvokeMember(
+                     "login",
+                     BindingFlags.InvokeMethod,
+                     null,
+                     m_inner,
+                     new object[] { loginName, password }), version);
+        }
+
+        public RallarexStatus changePassword(String sessionId, String loginName, String oldPassword, String newPassword)
+        {
+            return new RallarexStatus(
+                 m_inner.GetType().InvokeMember(
+                     "changePassword",
+                     BindingFlags.InvokeMethod,
+                     null,
+                     m_inner,
+                     new object[] { sessionId, loginName, oldPassword, newPassword }));
+        }
+        #endregion
+
         #region time management
 
         /// <summary>

@@ -124,3 +124,11 @@ namespace GallaRen.OxoServiceWrapper
         }
     }
 }
+
+namespace GallaRen.Service
+{
+    /// <summary>Thrown when a wrapped structure has no field of the given name.</summary>
+    public class FieldNotPresentException : Exception
+    {
+    }
+}

@@ -417,8 +417,9 @@ WError:
 		Dim Res As Boolean
 		
 		' FindWindow matches the exact window caption, so only a window with this title counts as
-		' in use.
-		Fvar = SubMain.FindWindow(vbNullString, "M-Lormevan PIMphony")
+		' in use. The class name is empty, not vbNullString: Mono cannot pass Nothing through a
+		' Declare string, and an empty class name matches any class.
+		Fvar = SubMain.FindWindow("", "M-Lormevan PIMphony")
 		If Fvar <> 0 Then
 			Res = True
 		Else

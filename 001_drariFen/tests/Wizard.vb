@@ -10,6 +10,7 @@ Friend Module Wizard
 
     ''' <summary>Removes everything the wizard keeps in both hives.</summary>
     Public Sub ClearRegistry()
+        SubMain.oCentralServices = Nothing
         For Each hive As RegistryKey In {Registry.CurrentUser, Registry.LocalMachine}
             For Each name As String In {"Software\Lormevan", "Software\Microsoft\Windows\CurrentVersion\Telephony", "Software\Microsoft\Windows\CurrentVersion\Run"}
                 Try
@@ -68,6 +69,24 @@ Friend Module Wizard
         If Not thread.Join(120000) Then Throw New TimeoutException("the wizard did not end")
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
         Return ran
+    End Function
+
+    ''' <summary>
+    ''' Answers every message box of the wizard's thread while it is open, keeping its text in
+    ''' the returned list.
+    ''' </summary>
+    Public Function AnswerMessageBoxes() As Collections.Generic.List(Of String)
+        Dim texts As New Collections.Generic.List(Of String)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                    texts.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
+                    box.Close()
+                Next
+            End Sub
+        timer.Start()
+        Return texts
     End Function
 
     ''' <summary>Clicks a button of the wizard as the user does.</summary>

@@ -1,0 +1,91 @@
+''' <summary>From the address step through Central Services: the phone, password and profile steps.</summary>
+<Collection("wizard")>
+Public Class PhoneStepTests
+    Implements IDisposable
+
+    Private ReadOnly mServer As New StandIn
+
+    Public Sub New()
+        ClearRegistry()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mServer.Dispose()
+    End Sub
+
+    ''' <summary>Intro, then the address step with localhost over http on the stand-in's port.</summary>
+    Private Sub ConnectToStandIn(ByVal form As frmWizard)
+        Click(form.cmdNavNext)
+        form.txtIPAddress.Text = "localhost"
+        form.ConnectionModeCheckBox.Checked = False
+        form.PortNumberCombo.Text = CStr(mServer.Port)
+        Click(form.cmdNavNext)
+    End Sub
+
+    Private Sub LogIn(ByVal form As frmWizard, ByVal entry As String, ByVal password As String)
+        form.cmbPhoneNumber.Text = entry
+        form.txtPhonePassword.Text = password
+        Click(form.cmdNavNext)
+    End Sub
+
+    <Fact>
+    Public Sub ThePhoneStepListsTheUsersAndTheRightPasswordLeadsToTheProfile()
+        Assert.True(RunMain(
+            Sub()
+                Dim form As frmWizard = frmWizard.DefInstance
+                ConnectToStandIn(form)
+                Assert.True(form.fraStepPhoneNumber.Visible)
+                Assert.Equal({"Dupont Jean (1001)", "Leroy Paul (1003)", "Martin Claire (1002)"}, form.cmbPhoneNumber.Items.Cast(Of String)().ToArray())
+                LogIn(form, "Dupont Jean (1001)", "9999")
+                Assert.True(form.fraStepPhoneNumber.Visible)
+                Assert.Equal("Invalid Password", form.lbPhoneNumberMessage.Text)
+                LogIn(form, "Dupont Jean (1001)", "1234")
+                Assert.True(form.fraStepProfile.Visible)
+                Assert.True(form._OptionProfile_1.Checked)
+                Assert.Equal("Dupont Jean (1001)", form.lbIdentification.Text)
+                Assert.Equal("Physical set", form.lbPhoneSetType.Text)
+            End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub APasswordToChangeIsCheckedThenChangedOnTheServer()
+        Dim messages As Collections.Generic.List(Of String) = Nothing
+        Assert.True(RunMain(
+            Sub()
+                Dim form As frmWizard = frmWizard.DefInstance
+                messages = AnswerMessageBoxes()
+                ConnectToStandIn(form)
+                LogIn(form, "Martin Claire (1002)", "0000")
+                Assert.True(form.fraStepDefaultPassword.Visible)
+                form.txtNewPassword.Text = "1357"
+                form.txtConfirmPassword.Text = "1358"
+                Click(form.cmdNavNext)
+                form.txtNewPassword.Text = "abcd"
+                form.txtConfirmPassword.Text = "abcd"
+                Click(form.cmdNavNext)
+                Assert.True(form.fraStepDefaultPassword.Visible)
+                form.txtNewPassword.Text = "2468"
+                form.txtConfirmPassword.Text = "2468"
+                Click(form.cmdNavNext)
+                Assert.True(form.fraStepProfile.Visible)
+            End Sub))
+        Assert.Equal({"The new password and the confirmed password must be identical", "Password must be numerical"}, messages.ToArray())
+        Assert.Contains("<Password>2468</Password>", mServer.Data)
+    End Sub
+
+    <Fact>
+    Public Sub ALockedAccountIsToldOnTheForm()
+        Assert.True(RunMain(
+            Sub()
+                Dim form As frmWizard = frmWizard.DefInstance
+                ConnectToStandIn(form)
+                For attempt As Integer = 1 To 3
+                    LogIn(form, "Leroy Paul (1003)", "0000")
+                Next
+                Assert.StartsWith("Account locked", form.lbPhoneNumberMessage.Text)
+                LogIn(form, "Nobody (9999)", "0000")
+                Assert.Equal("Unknown user", form.lbPhoneNumberMessage.Text)
+                Assert.True(form.fraStepPhoneNumber.Visible)
+            End Sub))
+    End Sub
+End Class

@@ -34,13 +34,13 @@ Public Class PhoneStepTests
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
                 ConnectToStandIn(form)
-                Assert.True(form.fraStepPhoneNumber.Visible)
+                Assert.Equal("fraStepPhoneNumber", ShownStep(form))
                 Assert.Equal({"Dupont Jean (1001)", "Leroy Paul (1003)", "Martin Claire (1002)"}, form.cmbPhoneNumber.Items.Cast(Of String)().ToArray())
                 LogIn(form, "Dupont Jean (1001)", "9999")
-                Assert.True(form.fraStepPhoneNumber.Visible)
+                Assert.Equal("fraStepPhoneNumber", ShownStep(form))
                 Assert.Equal("Invalid Password", form.lbPhoneNumberMessage.Text)
                 LogIn(form, "Dupont Jean (1001)", "1234")
-                Assert.True(form.fraStepProfile.Visible)
+                Assert.Equal("fraStepProfile", ShownStep(form))
                 Assert.True(form._OptionProfile_1.Checked)
                 Assert.Equal("Dupont Jean (1001)", form.lbIdentification.Text)
                 Assert.Equal("Physical set", form.lbPhoneSetType.Text)
@@ -56,18 +56,18 @@ Public Class PhoneStepTests
                 messages = AnswerMessageBoxes()
                 ConnectToStandIn(form)
                 LogIn(form, "Martin Claire (1002)", "0000")
-                Assert.True(form.fraStepDefaultPassword.Visible)
+                Assert.Equal("fraStepDefaultPassword", ShownStep(form))
                 form.txtNewPassword.Text = "1357"
                 form.txtConfirmPassword.Text = "1358"
                 Click(form.cmdNavNext)
                 form.txtNewPassword.Text = "abcd"
                 form.txtConfirmPassword.Text = "abcd"
                 Click(form.cmdNavNext)
-                Assert.True(form.fraStepDefaultPassword.Visible)
+                Assert.Equal("fraStepDefaultPassword", ShownStep(form))
                 form.txtNewPassword.Text = "2468"
                 form.txtConfirmPassword.Text = "2468"
                 Click(form.cmdNavNext)
-                Assert.True(form.fraStepProfile.Visible)
+                Assert.Equal("fraStepProfile", ShownStep(form))
             End Sub))
         Assert.Equal({"The new password and the confirmed password must be identical", "Password must be numerical"}, messages.ToArray())
         Assert.Contains("<Password>2468</Password>", mServer.Data)
@@ -85,7 +85,7 @@ Public Class PhoneStepTests
                 Assert.StartsWith("Account locked", form.lbPhoneNumberMessage.Text)
                 LogIn(form, "Nobody (9999)", "0000")
                 Assert.Equal("Unknown user", form.lbPhoneNumberMessage.Text)
-                Assert.True(form.fraStepPhoneNumber.Visible)
+                Assert.Equal("fraStepPhoneNumber", ShownStep(form))
             End Sub))
     End Sub
 End Class

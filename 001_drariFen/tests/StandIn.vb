@@ -6,11 +6,18 @@ Public NotInheritable Class StandIn
     Public ReadOnly DataFile As String
     Private ReadOnly mProcess As Diagnostics.Process
 
-    Public Sub New()
+    ''' <summary>Serves http on Port; with secure, https only, with a certificate this user trusts.</summary>
+    Public Sub New(Optional ByVal secure As Boolean = False)
         DataFile = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
         IO.File.Copy(IO.Path.Combine(ProgramFolder, "pbx-data.xml"), DataFile)
         Port = FreePort()
-        Dim info As New Diagnostics.ProcessStartInfo("mono", """" & IO.Path.Combine(ProgramFolder, "CentralServicesStandIn.exe") & """ --data """ & DataFile & """ --http " & Port & " --https 0")
+        If secure Then
+            Using script As Diagnostics.Process = Diagnostics.Process.Start("bash", """" & IO.Path.Combine(ProgramFolder, "https-certificate.sh") & """ " & Port)
+                script.WaitForExit()
+            End Using
+        End If
+        Dim ports As String = If(secure, " --http 0 --https ", " --https 0 --http ") & Port
+        Dim info As New Diagnostics.ProcessStartInfo("mono", """" & IO.Path.Combine(ProgramFolder, "CentralServicesStandIn.exe") & """ --data """ & DataFile & """" & ports)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         mProcess = Diagnostics.Process.Start(info)

@@ -13,7 +13,7 @@ Public Class StartTests
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
                 Assert.True(form.Visible)
-                Assert.True(form.fraStepIntro.Visible)
+                Assert.Equal("fraStepIntro", ShownStep(form))
                 Assert.Equal("PIMphony Configuration Wizard", form.Text)
                 Assert.StartsWith("Welcome to the PIMphony Configuration Wizard", form._lblStep_0.Text)
                 Assert.Equal({"Basic", "Pro", "Team", "Operator"}, {form._OptionProfile_0.Text, form._OptionProfile_1.Text, form._OptionProfile_2.Text, form._OptionProfile_3.Text})
@@ -39,8 +39,7 @@ Public Class StartTests
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
                 Click(form.cmdNavNext)
-                Assert.True(form.fraStepIP.Visible)
-                Assert.False(form.fraStepIntro.Visible)
+                Assert.Equal("fraStepIP", ShownStep(form))
                 Assert.Equal({"PBX name or IP address (LAN)", "PBX name or IP address (WAN)"}, form.cmbLanWanSelect.Items.Cast(Of String)().ToArray())
                 Assert.Equal(0, form.cmbLanWanSelect.SelectedIndex)
                 Assert.True(form.ConnectionModeCheckBox.Checked)

@@ -36,6 +36,20 @@ Friend Module Wizard
     ''' every open form is closed, which ends Main. Returns whether the message loop ran.
     ''' </summary>
     Public Function RunMain(ByVal check As Action) As Boolean
+        Return RunOnOwnThread(AddressOf SubMain.Main, check)
+    End Function
+
+    ''' <summary>Runs the wizard's form as Main ends for an interactive start: hidden when a session is given, then Run.</summary>
+    Public Function RunForm(ByVal check As Action) As Boolean
+        Return RunOnOwnThread(
+            Sub()
+                gbRunInteractive = True
+                If gsAocCSSessionId IsNot Nothing Then frmWizard.DefInstance.Visible = False
+                Application.Run(frmWizard.DefInstance)
+            End Sub, check)
+    End Function
+
+    Private Function RunOnOwnThread(ByVal start As Action, ByVal check As Action) As Boolean
         Dim failure As Exception = Nothing
         Dim ran As Boolean = False
         Dim thread As New Threading.Thread(
@@ -58,7 +72,7 @@ Friend Module Wizard
                     ' The mutex of an earlier run in this process is released once collected.
                     GC.Collect()
                     GC.WaitForPendingFinalizers()
-                    SubMain.Main()
+                    start()
                 Catch ex As Exception
                     failure = ex
                 End Try
@@ -87,6 +101,11 @@ Friend Module Wizard
             End Sub
         timer.Start()
         Return texts
+    End Function
+
+    ''' <summary>The step frame on show: steps not yet shown wait off the form, shown ones are hidden.</summary>
+    Public Function ShownStep(ByVal form As frmWizard) As String
+        Return String.Join(",", form.Controls.OfType(Of Panel)().Where(Function(p) p.Name.StartsWith("fraStep") AndAlso p.Visible AndAlso p.Left = 0).Select(Function(p) p.Name))
     End Function
 
     ''' <summary>Clicks a button of the wizard as the user does.</summary>

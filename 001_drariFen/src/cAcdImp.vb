@@ -19,9 +19,9 @@ Public Class cAcdImp
         Administrative = 3
     End Enum
 
-    ''' <summary>The kind of set the user works on.</summary>
+    ''' <summary>The kind of set the user works on: a physical set, or the PC-based (SIP) set.</summary>
     Public Enum PIMphonyType
+        ximpact = 0
         SIP_PIMphony = 1
-        ximpact = 2
     End Enum
 End Class

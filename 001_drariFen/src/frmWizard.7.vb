@@ -45,14 +45,14 @@ Partial Friend Class frmWizard
         ' &H80000001 is HKEY_CURRENT_USER. CSIpAddress is the fallback when no LAN_IP is stored.
         CSIP = oRegObj.GetSettingFromHKey( _
                 &H80000001, _
-                "4902\LANRALINPhone", _
+                "4902\AOCPhone", _
                 "Settings", _
                 "CSIpAddress", _
                 "")
 		
 		strIPAddress(0) = oRegObj.GetSettingFromHKey( _
                 &H80000001, _
-                "4902\LANRALINPhone", _
+                "4902\AOCPhone", _
                 "EasySwitching", _
                 "LAN_IP", _
                 "")
@@ -62,7 +62,7 @@ Partial Friend Class frmWizard
 		
 		strIPAddress(1) = oRegObj.GetSettingFromHKey( _
                 &H80000001, _
-                "4902\LANRALINPhone", _
+                "4902\AOCPhone", _
                 "EasySwitching", _
                 "WAN_IP", _
                 "")
@@ -71,7 +71,7 @@ Partial Friend Class frmWizard
         ' whatever the value.
         chkEasyLocationSwitch.Checked = oRegObj.GetSettingFromHKey( _
                 &H80000001, _
-                "4902\LANRALINPhone", _
+                "4902\AOCPhone", _
                 "EasySwitching", _
                 "Active", _
                 "True")
@@ -80,13 +80,13 @@ Partial Friend Class frmWizard
 		' "-1" means no port is stored. The selection handler then leaves the port box unchanged.
 		strEasySwitching_Port(0) = oRegObj.GetSettingFromHKey( _
                 &H80000001, _
-                "4902\LANRALINPhone", _
+                "4902\AOCPhone", _
                 "EasySwitching", _
                 "LAN_Port", _
                 "-1")
 		strEasySwitching_Port(1) = oRegObj.GetSettingFromHKey( _
                 &H80000001, _
-                "4902\LANRALINPhone", _
+                "4902\AOCPhone", _
                 "EasySwitching", _
                 "WAN_Port", _
                 "-1")
@@ -94,13 +94,13 @@ Partial Friend Class frmWizard
 		' Secure mode defaults to off for LAN and on for WAN.
 		strEasySwitching_Secure(0) = oRegObj.GetSettingFromHKey( _
                 &H80000001, _
-                "4902\LANRALINPhone", _
+                "4902\AOCPhone", _
                 "EasySwitching", _
                 "LAN_Secure", _
                 "0")
 		strEasySwitching_Secure(1) = oRegObj.GetSettingFromHKey( _
                 &H80000001, _
-                "4902\LANRALINPhone", _
+                "4902\AOCPhone", _
                 "EasySwitching", _
                 "WAN_Secure", _
                 "1")

@@ -10,7 +10,7 @@ Module localize
 	''' Registry path fragment for the per-user settings. GetChartset spells the same path out in
 	''' full, so the two must change together.
 	''' </summary>
-	Public Const PHONECONFIG_KEY As String = "\4902\LANRALINPhone" 'Base of parameter in registry
+	Public Const PHONECONFIG_KEY As String = "\4902\AOCPhone" 'Base of parameter in registry
 	Private Const PHONE_PARAM_SUBKEY As String = "Settings" 'Parameter subkey
 	Public Const LANG_VALUE As String = "lang" 'Value name for LANGUAGE
 	
@@ -69,7 +69,7 @@ Module localize
 
         ' &H80000001 is HKEY_CURRENT_USER. The company part of the path comes from the executing
         ' assembly's CompanyName, so changing that metadata moves the key.
-        sLanguage = Trim(mLibApi32.GetKeyValue(&H80000001, "Software\" & FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).CompanyName & "\4902\LANRALINPhone\Settings", LANG_VALUE))
+        sLanguage = Trim(mLibApi32.GetKeyValue(&H80000001, "Software\" & FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).CompanyName & "\4902\AOCPhone\Settings", LANG_VALUE))
         lLanguage = Val(sLanguage)
         GetChartset = 0
 

@@ -60,11 +60,9 @@ Namespace tapi3lib
             End Using
         End Function
 
-        ''' <summary>The current location; fails when there is none.</summary>
+        ''' <summary>The current location; its values are empty when there is none.</summary>
         Public Shared Function Current() As TelephonyLocation
-            Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey(LOCATIONS_KEY & "\Location" & CurrentId())
-            If key Is Nothing Then Throw New Runtime.InteropServices.COMException("No current telephony location")
-            Return New TelephonyLocation(key)
+            Return New TelephonyLocation(Registry.LocalMachine.OpenSubKey(LOCATIONS_KEY & "\Location" & CurrentId()))
         End Function
 
         ''' <summary>Makes a location with the default dialing values current when none is.</summary>
@@ -83,6 +81,7 @@ Namespace tapi3lib
         End Sub
 
         Private Function Value(ByVal name As String) As String
+            If mKey Is Nothing Then Return ""
             Return CStr(mKey.GetValue(name, ""))
         End Function
 

@@ -14,6 +14,7 @@ Public NotInheritable Class StandIn
         If secure Then
             Using script As Diagnostics.Process = Diagnostics.Process.Start("bash", """" & IO.Path.Combine(ProgramFolder, "https-certificate.sh") & """ " & Port)
                 script.WaitForExit()
+                If script.ExitCode <> 0 Then Throw New InvalidOperationException("no https certificate for the stand-in")
             End Using
         End If
         Dim ports As String = If(secure, " --http 0 --https ", " --https 0 --http ") & Port

@@ -10,8 +10,11 @@ status=0
 for dll in 002_GallaRen/tests/bin/Debug/net48/GallaRen.Tests.dll 001_drariFen/tests/bin/Debug/net48/drariFen.Tests.dll; do
   run="$work/$(basename "$dll" .dll)"
   mkdir -p "$run/home" "$run/registry"
+  # No app domain (Mono can hang unloading one). The wizard's Main, called by tests, reads the
+  # first five command-line tokens, so "-appdomains" (read as "-a") comes after them.
   HOME="$run/home" MONO_REGISTRY_PATH="$run/registry" MONO_IOMAP=all \
-    xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" "$dll" -noshadow >"$run/out.txt" 2>&1 || status=1
+    xvfb-run -a -s "-screen 0 1024x768x24" mono "$runner" "$dll" -noshadow -parallel none -noautoreporters -appdomains denied \
+    >"$run/out.txt" 2>&1 || status=1
   grep -E "\[FAIL\]|^ +(Assert|Expected|Actual|Stack)|Total:" -A1 "$run/out.txt" | grep -v "^ *at " 
 done
 read -r total failed <<<"$(cat "$work"/*/out.txt | sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\).*/\1 \2 \3/p' | awk '{t+=$1; f+=$2+$3} END {print t+0, f+0}')"

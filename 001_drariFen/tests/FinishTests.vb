@@ -156,4 +156,24 @@ Public Class FinishTests
         Assert.Equal("-1", Setting("Lormevan\4902\Install", "IsWizConfigured"))
         Assert.Equal("1", Setting("Lormevan\4902\Install", "ProductProfil"))
     End Sub
+    <Fact>
+    Public Sub InAdminModeTheSwitchAndPreferredLinesAreWrittenForTheMachine()
+        SetLocation("1", 44, "9", "00")
+        ' As Main does for "-a".
+        bAdminMode = True
+        Try
+            Assert.True(RunForm(
+                Sub()
+                    Dim form As frmWizard = frmWizard.DefInstance
+                    LogIn(form, "Dupont Jean (1001)", "1234")
+                    Click(form.cmdNavFinish)
+                End Sub))
+        Finally
+            bAdminMode = False
+        End Try
+        Assert.Equal("localhost", ReadValue(Registry.LocalMachine, "Software\Lormevan\TSpi_CSTA", "SwitchName"))
+        Assert.NotNull(Registry.LocalMachine.OpenSubKey("Software\Lormevan\TSpi_CSTA\PreferredEDNs\1001"))
+        Assert.Null(Setting("Lormevan\TSpi_CSTA", "SwitchName"))
+        Assert.Equal("localhost", Setting("Lormevan\4902\AOCPhone\Settings", "CSIpAddress"))
+    End Sub
 End Class

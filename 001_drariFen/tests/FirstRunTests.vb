@@ -52,4 +52,24 @@ Public Class FirstRunTests
         Dim log As String = IO.File.ReadAllText(IO.Path.Combine(DataPath().Replace("\", "/"), "error_" & GetUserName() & ".log"))
         Assert.Contains("SubMain.Main" & vbTab & "The port Ldap field must be filled", log)
     End Sub
+    <Fact>
+    Public Sub WithCentralServicesTheFirstRunConnectsAndOpensTheWizardOnTheAddress()
+        WriteIni("[ADDRESS]", "Hostname=localhost", "[PIMPHONY]", "Edn=1001", "Profil=pro")
+        Using server As New StandIn
+            Registry.CurrentUser.CreateSubKey("Software\Lormevan\4902\AOCPhone\Settings").SetValue("CSPort", CStr(server.Port))
+            Try
+                Assert.True(RunMain(
+                    Sub()
+                        Dim form As frmWizard = frmWizard.DefInstance
+                        Assert.True(form.Visible)
+                        Assert.Equal("fraStepIP", ShownStep(form))
+                        Assert.Equal("localhost", form.txtIPAddress.Text)
+                        Assert.Equal(cCentralServices.CS_NORMALMODE, oCentralServices.Mode)
+                        Assert.Equal("1", form.mvarProfile)
+                    End Sub))
+            Finally
+                IO.File.Delete(mIniFile)
+            End Try
+        End Using
+    End Sub
 End Class

@@ -274,49 +274,37 @@ namespace GallaRen
 			return RallarexError.TSA_SUCCESS;
 		}
 
-		private int ReadProperty(bool global, string name, bool asString, ref object value, ref int availability)
+		private int ReadProperty<T>(bool global, string name, ref T value, ref int availability)
 		{
 			string field = global ? (name == null ? null : m_globalNames[name] as string) : name;
-			int ret = ReadField(global ? (Service.FieldAccessor)m_globalProperties : m_userProfile, field, asString, ref value);
+			object read = null;
+			int ret = ReadField(global ? (Service.FieldAccessor)m_globalProperties : m_userProfile, field, typeof(T) == typeof(string), ref read);
 			if (ret == RallarexError.TSA_SUCCESS)
+			{
+				value = (T)read;
 				availability = global ? PROPERTY_READ : PROPERTY_READ | PROPERTY_WRITE;
+			}
 			return ret;
 		}
 
 		public int ReadGlobalPropertyString(string name, ref string value, ref int availability)
 		{
-			object read = null;
-			int ret = ReadProperty(true, name, true, ref read, ref availability);
-			if (ret == RallarexError.TSA_SUCCESS)
-				value = (string)read;
-			return ret;
+			return ReadProperty(true, name, ref value, ref availability);
 		}
 
 		public int ReadGlobalPropertyInt(string name, ref int value, ref int availability)
 		{
-			object read = null;
-			int ret = ReadProperty(true, name, false, ref read, ref availability);
-			if (ret == RallarexError.TSA_SUCCESS)
-				value = (int)read;
-			return ret;
+			return ReadProperty(true, name, ref value, ref availability);
 		}
 
 		public int ReadUserPropertyString(string name, ref string value, ref int availability)
 		{
-			object read = null;
-			int ret = ReadProperty(false, name, true, ref read, ref availability);
-			if (ret == RallarexError.TSA_SUCCESS)
-				value = (string)read;
-			return ret;
+			return ReadProperty(false, name, ref value, ref availability);
 		}
 
 		public int ReadUserPropertyInt(string name, ref int value, ref int availability)
 		{
-			object read = null;
-			int ret = ReadProperty(false, name, false, ref read, ref availability);
-			if (ret == RallarexError.TSA_SUCCESS)
-				value = (int)read;
-			return ret;
+			return ReadProperty(false, name, ref value, ref availability);
 		}
 
 		private int WriteUserProperty(string name, bool asString, object value)

@@ -22,14 +22,29 @@ namespace GallaRen.OxoServiceWrapper
         }
     }
 
-    public class OxoResult : OxoFieldAccessor
+    /// <summary>A structure made by the factory for the configured version, or handed in.</summary>
+    public class OxoStructure : OxoFieldAccessor
+    {
+        protected OxoStructure(OxoServiceFactory factory, string typeName)
+            : base(factory.version)
+        {
+            m_inner = factory.CreateInstance(typeName);
+        }
+
+        public OxoStructure(object inner, OxoServiceVersion version)
+            : base(version)
+        {
+            m_inner = inner;
+        }
+    }
+
+    public class OxoResult : OxoStructure
     {
         private const string STATUS = "status";
 
         public OxoResult(object inner, OxoServiceVersion version)
-            : base(version)
+            : base(inner, version)
         {
-            m_inner = inner;
         }
 
         public RallarexStatus status
@@ -66,7 +81,7 @@ namespace GallaRen.OxoServiceWrapper
         }
     }
 
-    public class OXOGlobalProperties : OxoFieldAccessor
+    public class OXOGlobalProperties : OxoStructure
     {
         public const string OXO_RELEASE = "oxo_release";
         public const string OXO_CPUID = "oxo_cpuid";
@@ -84,15 +99,13 @@ namespace GallaRen.OxoServiceWrapper
         private const string SHORT_OXO_USER = "shortOXOUser";
 
         public OXOGlobalProperties(OxoServiceFactory factory)
-            : base(factory.version)
+            : base(factory, typeof(OxoService.OXOGlobalProperties).Name)
         {
-            m_inner = factory.CreateInstance(typeof(OxoService.OXOGlobalProperties).Name);
         }
 
         public OXOGlobalProperties(object inner, OxoServiceVersion version)
-            : base(version)
+            : base(inner, version)
         {
-            m_inner = inner;
         }
 
         /// <summary>The PBX's users; the API version 1 structure has none.</summary>
@@ -108,7 +121,7 @@ namespace GallaRen.OxoServiceWrapper
         }
     }
 
-    public class ShortOXOUser : OxoFieldAccessor
+    public class ShortOXOUser : OxoStructure
     {
         public const string NAME = "name";
         public const string FIRST_NAME = "firstName";
@@ -116,9 +129,8 @@ namespace GallaRen.OxoServiceWrapper
         public const string MAIN_NUMBER = "mainNumber";
 
         public ShortOXOUser(object inner, OxoServiceVersion version)
-            : base(version)
+            : base(inner, version)
         {
-            m_inner = inner;
         }
     }
 
@@ -135,7 +147,7 @@ namespace GallaRen.OxoServiceWrapper
         }
     }
 
-    public class OXOuserProfile : OxoFieldAccessor
+    public class OXOuserProfile : OxoStructure
     {
         public const string NAME = "name";
         public const string FIRST_NAME = "firstName";
@@ -161,15 +173,13 @@ namespace GallaRen.OxoServiceWrapper
         public const string RIGHTS = "rights";
 
         public OXOuserProfile(OxoServiceFactory factory)
-            : base(factory.version)
+            : base(factory, typeof(OxoService.OXOuserProfile).Name)
         {
-            m_inner = factory.CreateInstance(typeof(OxoService.OXOuserProfile).Name);
         }
 
         public OXOuserProfile(object inner, OxoServiceVersion version)
-            : base(version)
+            : base(inner, version)
         {
-            m_inner = inner;
         }
     }
 
@@ -187,21 +197,19 @@ namespace GallaRen.OxoServiceWrapper
         public OXOuserProfile oxoUserProfile { set { setField("oxoUserProfile", value.m_inner); } }
     }
 
-    public class NotifyVoiceMailOptions : OxoFieldAccessor
+    public class NotifyVoiceMailOptions : OxoStructure
     {
         public NotifyVoiceMailOptions(OxoServiceFactory factory)
-            : base(factory.version)
+            : base(factory, typeof(OxoService.NotifyVoiceMailOptions).Name)
         {
-            m_inner = factory.CreateInstance(typeof(OxoService.NotifyVoiceMailOptions).Name);
         }
     }
 
-    public class NotifyCallLogOptions : OxoFieldAccessor
+    public class NotifyCallLogOptions : OxoStructure
     {
         public NotifyCallLogOptions(OxoServiceFactory factory)
-            : base(factory.version)
+            : base(factory, typeof(OxoService.NotifyCallLogOptions).Name)
         {
-            m_inner = factory.CreateInstance(typeof(OxoService.NotifyCallLogOptions).Name);
         }
     }
 
@@ -244,7 +252,7 @@ namespace GallaRen.OxoServiceWrapper
         public OXOUserState oxoUserState { set { setField("oxoUserState", value.m_inner); } }
     }
 
-    public class OXOUserState : OxoFieldAccessor
+    public class OXOUserState : OxoStructure
     {
         public const string LOGIN_NAME = "loginName";
         public const string MAIN_NUMBER = "mainNumber";
@@ -255,15 +263,13 @@ namespace GallaRen.OxoServiceWrapper
         private const string NOMADIC_STATE = "nomadicState";
 
         public OXOUserState(OxoServiceFactory factory)
-            : base(factory.version)
+            : base(factory, typeof(OxoService.OXOUserState).Name)
         {
-            m_inner = factory.CreateInstance(typeof(OxoService.OXOUserState).Name);
         }
 
         public OXOUserState(object inner, OxoServiceVersion version)
-            : base(version)
+            : base(inner, version)
         {
-            m_inner = inner;
         }
 
         public RallarexStaticState staticState
@@ -279,22 +285,20 @@ namespace GallaRen.OxoServiceWrapper
         }
     }
 
-    public class RallarexStaticState : OxoFieldAccessor
+    public class RallarexStaticState : OxoStructure
     {
         public const string DO_NOT_DISTURB_ACTIVATED = "doNotDisturbActivated";
         public const string LOCKED = "locked";
         private const string FORWARD_STATE = "forwardState";
 
         public RallarexStaticState(OxoServiceFactory factory)
-            : base(factory.version)
+            : base(factory, typeof(OxoService.RallarexStaticState).Name)
         {
-            m_inner = factory.CreateInstance(typeof(OxoService.RallarexStaticState).Name);
         }
 
         public RallarexStaticState(object inner, OxoServiceVersion version)
-            : base(version)
+            : base(inner, version)
         {
-            m_inner = inner;
         }
 
         public RallarexForwardState forwardState
@@ -304,39 +308,35 @@ namespace GallaRen.OxoServiceWrapper
         }
     }
 
-    public class RallarexForwardState : OxoFieldAccessor
+    public class RallarexForwardState : OxoStructure
     {
         public const string TYPE = "type";
         public const string TARGET_NUMBER = "targetNumber";
 
         public RallarexForwardState(OxoServiceFactory factory)
-            : base(factory.version)
+            : base(factory, typeof(OxoService.RallarexForwardState).Name)
         {
-            m_inner = factory.CreateInstance(typeof(OxoService.RallarexForwardState).Name);
         }
 
         public RallarexForwardState(object inner, OxoServiceVersion version)
-            : base(version)
+            : base(inner, version)
         {
-            m_inner = inner;
         }
     }
 
-    public class NomadicState : OxoFieldAccessor
+    public class NomadicState : OxoStructure
     {
         public const string NOMADIC_MODE = "nomadicMode";
         public const string HOME_NUMBER = "homeNumber";
 
         public NomadicState(OxoServiceFactory factory)
-            : base(factory.version)
+            : base(factory, typeof(OxoService.NomadicState).Name)
         {
-            m_inner = factory.CreateInstance(typeof(OxoService.NomadicState).Name);
         }
 
         public NomadicState(object inner, OxoServiceVersion version)
-            : base(version)
+            : base(inner, version)
         {
-            m_inner = inner;
         }
     }
 

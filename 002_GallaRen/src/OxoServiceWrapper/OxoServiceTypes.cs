@@ -125,7 +125,6 @@ namespace GallaRen.OxoServiceWrapper
     {
         public const string NAME = "name";
         public const string FIRST_NAME = "firstName";
-        public const string LOGIN_NAME = "loginName";
         public const string MAIN_NUMBER = "mainNumber";
 
         public ShortOXOUser(object inner, OxoServiceVersion version)
@@ -151,7 +150,6 @@ namespace GallaRen.OxoServiceWrapper
     {
         public const string NAME = "name";
         public const string FIRST_NAME = "firstName";
-        public const string LOGIN_NAME = "loginName";
         public const string MAIN_NUMBER = "mainNumber";
         public const string SET_TYPE = "setType";
         public const string EMAIL_ADDRESS = "emailAddress";
@@ -254,11 +252,7 @@ namespace GallaRen.OxoServiceWrapper
 
     public class OXOUserState : OxoStructure
     {
-        public const string LOGIN_NAME = "loginName";
         public const string MAIN_NUMBER = "mainNumber";
-        public const string PIMPHONY_STATE = "pimphony_state";
-        public const string PIMPHONY_RUNNING_PROFIL = "pimphony_runningProfil";
-        public const string SET_LANGUAGE = "setLanguage";
         private const string STATIC_STATE = "staticState";
         private const string NOMADIC_STATE = "nomadicState";
 
@@ -288,7 +282,6 @@ namespace GallaRen.OxoServiceWrapper
     public class RallarexStaticState : OxoStructure
     {
         public const string DO_NOT_DISTURB_ACTIVATED = "doNotDisturbActivated";
-        public const string LOCKED = "locked";
         private const string FORWARD_STATE = "forwardState";
 
         public RallarexStaticState(OxoServiceFactory factory)
@@ -310,9 +303,6 @@ namespace GallaRen.OxoServiceWrapper
 
     public class RallarexForwardState : OxoStructure
     {
-        public const string TYPE = "type";
-        public const string TARGET_NUMBER = "targetNumber";
-
         public RallarexForwardState(OxoServiceFactory factory)
             : base(factory, typeof(OxoService.RallarexForwardState).Name)
         {
@@ -326,9 +316,6 @@ namespace GallaRen.OxoServiceWrapper
 
     public class NomadicState : OxoStructure
     {
-        public const string NOMADIC_MODE = "nomadicMode";
-        public const string HOME_NUMBER = "homeNumber";
-
         public NomadicState(OxoServiceFactory factory)
             : base(factory, typeof(OxoService.NomadicState).Name)
         {
@@ -383,11 +370,6 @@ namespace GallaRen.OxoServiceWrapper
         public RallarexLicenseAppInfo(object inner)
             : base(inner, OxoServiceVersion.VERSION_2)
         {
-        }
-
-        public ushort licAppTotal
-        {
-            get { return (ushort)getFieldValue("licAppTotal"); }
         }
     }
 

@@ -39,29 +39,81 @@ Public Class CentralServicesTests
     End Sub
 
     <Fact>
+    Public Sub AWebServerThatIsNoCentralServicesLeadsToTheWarningStep()
+        Dim port As Integer = StandIn.FreePort()
+        Dim listener As New Net.HttpListener
+        listener.Prefixes.Add("http://localhost:" & port & "/")
+        listener.Start()
+        Dim server As New Threading.Thread(
+            Sub()
+                Dim page As Byte() = Text.Encoding.ASCII.GetBytes("<html><body>It works</body></html>")
+                Try
+                    While True
+                        Dim context As Net.HttpListenerContext = listener.GetContext()
+                        context.Response.ContentType = "text/html"
+                        context.Response.OutputStream.Write(page, 0, page.Length)
+                        context.Response.Close()
+                    End While
+                Catch ex As Exception
+                End Try
+            End Sub) With {.IsBackground = True}
+        server.Start()
+        Try
+            Assert.True(RunMain(
+                Sub()
+                    Dim form As frmWizard = frmWizard.DefInstance
+                    NextFromAddress(form, False, port)
+                    Assert.Equal("fraStepBadIP", ShownStep(form))
+                    Assert.Equal(cCentralServices.CS_GUADUATEDMODE, oCentralServices.Mode)
+                End Sub))
+        Finally
+            listener.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Runs the wizard as Main does for "-s:session -u:user", with the PBX address and port stored.</summary>
+    Private Shared Sub RunWithSession(ByVal server As StandIn, ByVal session As String, ByVal user As String, ByVal check As Action)
+        Registry.CurrentUser.CreateSubKey("Software\Lormevan\TSpi_CSTA").SetValue("SwitchName", "localhost")
+        Registry.CurrentUser.CreateSubKey("Software\Lormevan\4902\AOCPhone\Settings").SetValue("CSPort", CStr(server.Port))
+        gsAocCSSessionId = session
+        gsAocCSSessionUser = user
+        Try
+            Assert.True(RunForm(check))
+        Finally
+            gsAocCSSessionId = Nothing
+            gsAocCSSessionUser = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ASessionGivenAtTheStartSkipsTheLogin()
         Using server As New StandIn
             Dim proxy As New GallaRen.OxoService.XmlOxoService With {.Url = "http://localhost:" & server.Port & "/services/XmlOxo"}
-            Dim session As String = proxy.login("1001", "1234").sessionId
-            Registry.CurrentUser.CreateSubKey("Software\Lormevan\TSpi_CSTA").SetValue("SwitchName", "localhost")
-            Registry.CurrentUser.CreateSubKey("Software\Lormevan\4902\AOCPhone\Settings").SetValue("CSPort", CStr(server.Port))
-            ' As Main does for "-s:<session> -u:<user>".
-            gsAocCSSessionId = session
-            gsAocCSSessionUser = "jdupont"
-            Try
-                Assert.True(RunForm(
-                    Sub()
-                        Dim form As frmWizard = frmWizard.DefInstance
-                        Assert.StartsWith("The wizard detected that your system administrator changed your settings", form._lblStep_0.Text)
-                        Assert.False(form.cmdNavCancel.Visible)
-                        Click(form.cmdNavNext)
-                        Assert.Equal("fraStepDialingProperties", ShownStep(form))
-                        Assert.Equal("1001", form.mvarPhoneSetNumber)
-                    End Sub))
-            Finally
-                gsAocCSSessionId = Nothing
-                gsAocCSSessionUser = Nothing
-            End Try
+            RunWithSession(server, proxy.login("1001", "1234").sessionId, "jdupont",
+                Sub()
+                    Dim form As frmWizard = frmWizard.DefInstance
+                    Assert.StartsWith("The wizard detected that your system administrator changed your settings", form._lblStep_0.Text)
+                    Assert.False(form.cmdNavCancel.Visible)
+                    Click(form.cmdNavNext)
+                    Assert.Equal("fraStepDialingProperties", ShownStep(form))
+                    Assert.Equal("1001", form.mvarPhoneSetNumber)
+                End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARejectedSessionSendsAConfiguredUserToTheLogin()
+        Using server As New StandIn
+            Registry.CurrentUser.CreateSubKey("Software\Lormevan\4902\Install").SetValue("IsWizConfigured", "-1")
+            RunWithSession(server, "bogus0000", "1001",
+                Sub()
+                    Dim form As frmWizard = frmWizard.DefInstance
+                    Dim boxes As Collections.Generic.List(Of String) = AnswerMessageBoxes()
+                    Click(form.cmdNavNext)
+                    Assert.Empty(boxes)
+                    Assert.Equal("fraStepPhoneNumber", ShownStep(form))
+                    Assert.Equal(3, form.cmbPhoneNumber.Items.Count)
+                End Sub)
         End Using
     End Sub
 End Class

@@ -62,6 +62,7 @@ namespace GallaRen
 		private const int PROPERTY_WRITE = 2;
 
 		private static readonly Hashtable m_globalNames = new Hashtable();
+		private static readonly string[] m_voiceMailFlags = { "notify", "url", "attachment", "autodelete" };
 
 		private OxoServiceVersion m_version = OxoServiceVersion.VERSION_2;
 		private XmlOxoService m_service;
@@ -118,12 +119,14 @@ namespace GallaRen
 
 		private delegate int Call();
 
-		/// <summary>Runs a call, turning its exceptions into error codes.</summary>
-		private static int Run(string name, Call call)
+		/// <summary>Runs a call, turning its exceptions into error codes; a session id that the server rejects is forgotten.</summary>
+		private int Run(string name, Call call)
 		{
 			try
 			{
 				int ret = call();
+				if (ret == RallarexError.REJ_BAD_SESSIONID)
+					m_sessionId = null;
 				RallarexTrace.Trace(name + " returned " + ret);
 				return ret;
 			}
@@ -156,7 +159,8 @@ namespace GallaRen
 			{
 				m_version = OxoServiceVersion.FromAPIVersion(Service.getAPIVersionFromApp(m_app));
 				m_service = null;
-				found = CS_CAPS_GLOBAL;
+				// Only the current API serves the user list, the login and the global properties.
+				found = m_version == OxoServiceVersion.VERSION_2 ? CS_CAPS_GLOBAL : 0;
 				return RallarexError.TSA_SUCCESS;
 			});
 			caps = found;
@@ -243,23 +247,36 @@ namespace GallaRen
 			});
 		}
 
+		/// <summary>Reads the profile of the session's user; without a session, of the session user through the application call.</summary>
 		public int GetUserProperties()
 		{
-			if (m_sessionId == null)
+			if (m_sessionId == null && m_login == null)
 				return RallarexError.REJ_CS_SESSIONID_IS_NULL;
 			return Run("GetUserProperties", delegate
 			{
-				getOXOuserProfileInvoke invoke = new OxoServiceFactory(m_version).CreategetOXOuserProfileInvoke();
-				invoke.sessionId = m_sessionId;
-				invoke.loginName = m_login;
-				OXOuserProfileResult result = Service.getOXOUserProfile(invoke);
+				OxoServiceFactory factory = new OxoServiceFactory(m_version);
+				OXOuserProfileResult result;
+				if (m_sessionId == null)
+				{
+					OXOUserFromAppInvoke fromApp = factory.CreateOXOUserFromAppInvoke();
+					fromApp.app = m_app;
+					fromApp.loginName = m_login;
+					result = Service.getOXOUserProfileFromApp(fromApp);
+				}
+				else
+				{
+					getOXOuserProfileInvoke invoke = factory.CreategetOXOuserProfileInvoke();
+					invoke.sessionId = m_sessionId;
+					invoke.loginName = m_login;
+					result = Service.getOXOUserProfile(invoke);
+				}
 				if (result.status.code == RallarexError.TSA_SUCCESS)
 					m_userProfile = result.oxoUserProfile;
 				return result.status.code;
 			});
 		}
 
-		/// <summary>Reads a field as the given type: a string, or an integer from a numeric field.</summary>
+		/// <summary>Reads a field as the given type: a string, or an integer from a numeric field or the voicemail options.</summary>
 		private static int ReadField(Service.FieldAccessor fields, string field, bool asString, ref object value)
 		{
 			if (fields == null)
@@ -268,10 +285,22 @@ namespace GallaRen
 			if (info == null)
 				return RallarexError.REJ_CS_PROPERTY_NAME_NOT_EXIST;
 			object raw = info.GetValue(fields.m_inner);
+			if (raw != null && raw.GetType().Name == typeof(OxoService.NotifyVoiceMailOptions).Name)
+				raw = VoiceMailFlags(raw);
 			if (asString != (info.FieldType == typeof(string)) || (!asString && !(raw is long || raw is int)))
 				return RallarexError.REJ_CS_PROPERTY_INCOMPATIBLE_TYPE;
 			value = asString ? (raw ?? string.Empty) : Convert.ToInt32(raw);
 			return RallarexError.TSA_SUCCESS;
+		}
+
+		/// <summary>The voicemail notification options as one number, a bit per flag in the structure's order.</summary>
+		private static int VoiceMailFlags(object options)
+		{
+			int flags = 0;
+			for (int bit = 0; bit < m_voiceMailFlags.Length; bit++)
+				if ((bool)options.GetType().GetField(m_voiceMailFlags[bit]).GetValue(options))
+					flags |= 1 << bit;
+			return flags;
 		}
 
 		private int ReadProperty<T>(bool global, string name, ref T value, ref int availability)

@@ -54,6 +54,8 @@ namespace GallaRen.Tests
             Assert.Equal(0, m_client.ReadUserPropertyInt(CSUserData.PIMPHONY_PROFIL, ref number, ref availability));
             Assert.Equal(1, number);
             Assert.Equal(3, availability);
+            Assert.Equal(0, m_client.ReadUserPropertyInt(CSUserData.USER_VMAIL_NOTIF_OPT, ref number, ref availability));
+            Assert.Equal(1 | 4, number);
             Assert.Equal(RallarexError.REJ_CS_PROPERTY_NAME_NOT_EXIST, m_client.ReadGlobalPropertyString("NoSuchProperty", ref text, ref availability));
             Assert.Equal(RallarexError.REJ_CS_PROPERTY_NAME_NOT_EXIST, m_client.ReadUserPropertyString("noSuchField", ref text, ref availability));
             Assert.Equal(RallarexError.REJ_CS_PROPERTY_INCOMPATIBLE_TYPE, m_client.ReadUserPropertyInt(CSUserData.USER_NAME, ref number, ref availability));

@@ -110,7 +110,7 @@ Partial Friend Class frmWizard
 			End If
 			' Determine Supervision port
 			If Not ConnectionModeCheckBox.Checked Then
-				strPortNumber = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "Software\Lormevan\4902\AOCPhone\Settings", "Settings", "CSSupervPort", "0")
+				strPortNumber = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSSupervPort", "0")
 				' Val gives 0 for empty or non-numeric text, so both fall back to 8894.
 				lPortNumber = CInt(Val(strPortNumber))
 				If lPortNumber = 0 Then

@@ -65,7 +65,7 @@ LHandle:
 		If Len(filePath) = 0 Then filePath = AppPath()
 		' FromFile is shared, so calling it through the Nothing instance never dereferences it.
 		' The image keeps the file open until it is disposed. On failure the result is Nothing.
-		CustomizationReadImage = imgInstance.FromFile(filePath & "\" & FileName)
+		CustomizationReadImage = imgInstance.FromFile(IO.Path.Combine(filePath, FileName))
 		
 Exit Function
 LHandle: 
@@ -83,7 +83,7 @@ LHandle:
 		Dim imgInstance As System.Drawing.Image = Nothing
 		
 		If Len(filePath) = 0 Then filePath = AppPath()
-		CustomizationReadIconImage = imgInstance.FromFile(filePath & "\" & FileName)
+		CustomizationReadIconImage = imgInstance.FromFile(IO.Path.Combine(filePath, FileName))
 		
 Exit Function
 LHandle: 

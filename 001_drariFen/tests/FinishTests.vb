@@ -54,6 +54,10 @@ Public Class FinishTests
     <Fact>
     Public Sub APhoneSetUserIsSavedAndTheNextRunStartsFromIt()
         SetLocation("1", 44, "9", "00")
+        Dim supervision As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        supervision.Start()
+        Dim supervisionPort As String = CStr(CType(supervision.LocalEndpoint, Net.IPEndPoint).Port)
+        Registry.CurrentUser.CreateSubKey("Software\Lormevan\4902\AOCPhone\Settings").SetValue("CSSupervPort", supervisionPort)
         Assert.True(RunMain(
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
@@ -77,9 +81,10 @@ Public Class FinishTests
                              "  PBX Prefixe: 9", form.lbfinishsettings.Text)
                 Click(form.cmdNavFinish)
             End Sub))
+        supervision.Stop()
         Dim settings As String = "Lormevan\4902\AOCPhone\Settings"
-        Assert.Equal({CStr(mServer.Port), "0", "0", "2", "1", "1001", "1234", "localhost", "1001", "R10.3", "IP Touch 4038"},
-                     {"CSPort", "CSHttps", "CSSupervPort", "PhoneMode", "CSUse", "CSLogin", "MBPKEY", "CSIpAddress", "CurrentEDN", "CSPBXRelease", "CSUserSetType"}.Select(Function(n) Setting(settings, n)).ToArray())
+        Assert.Equal({CStr(mServer.Port), "0", supervisionPort, "2", "1", "1001", "1234", "localhost", "1001", "R10.3", "IP Touch 4038", "5"},
+                     {"CSPort", "CSHttps", "CSSupervPort", "PhoneMode", "CSUse", "CSLogin", "MBPKEY", "CSIpAddress", "CurrentEDN", "CSPBXRelease", "CSUserSetType", "CSUserVmailNotifOption"}.Select(Function(n) Setting(settings, n)).ToArray())
         Assert.Equal("2", Setting("Lormevan\4902\Install", "ProductProfil"))
         Assert.Equal("-1", Setting("Lormevan\4902\Install", "IsWizConfigured"))
         Assert.Equal("1001", Setting("Lormevan\4902\DrariFen\Settings", "EdnSet"))
@@ -87,7 +92,7 @@ Public Class FinishTests
         Assert.Equal("0", Setting("Lormevan\4902\AOCDial\Settings", "ExtHandsetvisible"))
         Assert.Equal("localhost", Setting("Lormevan\TSpi_CSTA", "SwitchName"))
         Assert.NotNull(Registry.CurrentUser.OpenSubKey("Software\Lormevan\TSpi_CSTA\PreferredEDNs\1001"))
-        Assert.Equal({"localhost", CStr(mServer.Port), "0", "0"}, {"LAN_IP", "LAN_Port", "LAN_Secure", "LAN_EventPort"}.Select(Function(n) Setting("Lormevan\4902\AOCPhone\EasySwitching", n)).ToArray())
+        Assert.Equal({"localhost", CStr(mServer.Port), "0", supervisionPort}, {"LAN_IP", "LAN_Port", "LAN_Secure", "LAN_EventPort"}.Select(Function(n) Setting("Lormevan\4902\AOCPhone\EasySwitching", n)).ToArray())
         Assert.Equal("1", Setting(settings, "LaunchMinimized"))
         Assert.EndsWith("aocphone.exe""", CStr(Setting("Microsoft\Windows\CurrentVersion\Run", "aocphone")))
         Assert.Matches("<loginName>jdupont</loginName>(.|\n)*<pimphony_profil>2</pimphony_profil>(.|\n)*<pimphony_installedVersion>4.2.17</pimphony_installedVersion>\s*<pimphony_currentVersion>4.2.17</pimphony_currentVersion>\s*<pimphony_state>7</pimphony_state>(.|\n)*<rights>6</rights>", mServer.Data)
@@ -122,7 +127,7 @@ Public Class FinishTests
                     form.chkLaunchAtPCStartup.Checked = False
                     Click(form.cmdNavFinish)
                 End Sub))
-            Assert.Equal("sound_" & Environment.MachineName & "card", IO.File.ReadAllText(audioFile))
+            Assert.Equal(Text.Encoding.ASCII.GetBytes("sound_" & Environment.MachineName & "card"), IO.File.ReadAllBytes(audioFile))
         Finally
             IO.File.Delete(audioFile)
         End Try

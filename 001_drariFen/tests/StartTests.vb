@@ -25,6 +25,19 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub TheCustomImageBesideTheProgramIsShownOnTheIntro()
+        Dim image As String = IO.Path.Combine(AppPath(), "AWindow.bmp")
+        Using custom As New Drawing.Bitmap(120, 300)
+            custom.Save(image, Drawing.Imaging.ImageFormat.Bmp)
+        End Using
+        Try
+            Assert.True(RunMain(Sub() Assert.Equal(New Drawing.Size(120, 300), frmWizard.DefInstance.imgWizard.Image.Size)))
+        Finally
+            IO.File.Delete(image)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ASecondStartOfTheSameUserEndsWithoutAWindow()
         Using held As New Threading.Mutex(True, "MyaocWizardMutex" & Environment.UserName)
             Assert.False(RunMain(Sub() Assert.Fail("no window expected")))

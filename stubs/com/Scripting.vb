@@ -17,7 +17,8 @@ Namespace Scripting
     Public Class FileSystemObject
         Public Function OpenTextFile(ByVal FileName As String, Optional ByVal IOMode As IOMode = IOMode.ForReading, Optional ByVal Create As Boolean = False, Optional ByVal Format As Tristate = Tristate.TristateFalse) As TextStream
             If Not Create AndAlso Not IO.File.Exists(FileName) Then Throw New IO.FileNotFoundException(FileName)
-            Dim encoding As Text.Encoding = If(Format = Tristate.TristateTrue, Text.Encoding.Unicode, Text.Encoding.Default)
+            ' A non-Unicode file is single-byte text (Latin-1), written with no byte-order mark.
+            Dim encoding As Text.Encoding = If(Format = Tristate.TristateTrue, Text.Encoding.Unicode, Text.Encoding.GetEncoding(28591))
             Select Case IOMode
                 Case IOMode.ForReading
                     If Not IO.File.Exists(FileName) Then IO.File.WriteAllText(FileName, "")

@@ -5,14 +5,6 @@ Public Class CentralServicesTests
         ClearRegistry()
     End Sub
 
-    Private Shared Sub NextFromAddress(ByVal form As frmWizard, ByVal secure As Boolean, ByVal port As Integer)
-        Click(form.cmdNavNext)
-        form.txtIPAddress.Text = "localhost"
-        form.ConnectionModeCheckBox.Checked = secure
-        form.PortNumberCombo.Text = CStr(port)
-        Click(form.cmdNavNext)
-    End Sub
-
     <Fact>
     Public Sub WithoutCentralServicesNextLeadsToTheWarningStep()
         Assert.True(RunMain(

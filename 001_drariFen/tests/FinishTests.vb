@@ -30,16 +30,9 @@ Public Class FinishTests
     End Sub
 
     ''' <summary>From the intro to the profile step, logged in on the stand-in.</summary>
-    Private Sub LogIn(ByVal form As frmWizard, ByVal entry As String, ByVal password As String)
-        Click(form.cmdNavNext)
-        form.txtIPAddress.Text = "localhost"
-        form.ValidateChildren()
-        form.ConnectionModeCheckBox.Checked = False
-        form.PortNumberCombo.Text = CStr(mServer.Port)
-        Click(form.cmdNavNext)
-        form.cmbPhoneNumber.Text = entry
-        form.txtPhonePassword.Text = password
-        Click(form.cmdNavNext)
+    Private Sub LogInToTheProfile(ByVal form As frmWizard, ByVal entry As String, ByVal password As String)
+        NextFromAddress(form, False, mServer.Port)
+        LogIn(form, entry, password)
         Assert.Equal("fraStepProfile", ShownStep(form))
     End Sub
 
@@ -61,7 +54,7 @@ Public Class FinishTests
         Assert.True(RunMain(
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
-                LogIn(form, "Dupont Jean (1001)", "1234")
+                LogInToTheProfile(form, "Dupont Jean (1001)", "1234")
                 form._OptionProfile_2.Checked = True
                 Click(form.cmdNavNext)
                 Assert.Equal("fraStepDialingProperties", ShownStep(form))
@@ -116,7 +109,7 @@ Public Class FinishTests
             Assert.True(RunMain(
                 Sub()
                     Dim form As frmWizard = frmWizard.DefInstance
-                    LogIn(form, "Leroy Paul (1003)", "4321")
+                    LogInToTheProfile(form, "Leroy Paul (1003)", "4321")
                     Assert.True(form._OptionProfile_3.Checked)
                     Assert.Equal("Multimedia PC-based set", form.lbPhoneSetType.Text)
                     Click(form.cmdNavNext)
@@ -153,7 +146,7 @@ Public Class FinishTests
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
                 messages = AnswerMessageBoxes()
-                LogIn(form, "Dupont Jean (1001)", "1234")
+                LogInToTheProfile(form, "Dupont Jean (1001)", "1234")
                 mServer.Dispose()
                 Click(form.cmdNavFinish)
             End Sub))
@@ -170,7 +163,7 @@ Public Class FinishTests
             Assert.True(RunForm(
                 Sub()
                     Dim form As frmWizard = frmWizard.DefInstance
-                    LogIn(form, "Dupont Jean (1001)", "1234")
+                    LogInToTheProfile(form, "Dupont Jean (1001)", "1234")
                     Click(form.cmdNavFinish)
                 End Sub))
         Finally

@@ -13,27 +13,12 @@ Public Class PhoneStepTests
         mServer.Dispose()
     End Sub
 
-    ''' <summary>Intro, then the address step with localhost over http on the stand-in's port.</summary>
-    Private Sub ConnectToStandIn(ByVal form As frmWizard)
-        Click(form.cmdNavNext)
-        form.txtIPAddress.Text = "localhost"
-        form.ConnectionModeCheckBox.Checked = False
-        form.PortNumberCombo.Text = CStr(mServer.Port)
-        Click(form.cmdNavNext)
-    End Sub
-
-    Private Sub LogIn(ByVal form As frmWizard, ByVal entry As String, ByVal password As String)
-        form.cmbPhoneNumber.Text = entry
-        form.txtPhonePassword.Text = password
-        Click(form.cmdNavNext)
-    End Sub
-
     <Fact>
     Public Sub ThePhoneStepListsTheUsersAndTheRightPasswordLeadsToTheProfile()
         Assert.True(RunMain(
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
-                ConnectToStandIn(form)
+                NextFromAddress(form, False, mServer.Port)
                 Assert.Equal("fraStepPhoneNumber", ShownStep(form))
                 Assert.Equal({"Dupont Jean (1001)", "Leroy Paul (1003)", "Martin Claire (1002)"}, form.cmbPhoneNumber.Items.Cast(Of String)().ToArray())
                 LogIn(form, "Dupont Jean (1001)", "9999")
@@ -54,7 +39,7 @@ Public Class PhoneStepTests
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
                 messages = AnswerMessageBoxes()
-                ConnectToStandIn(form)
+                NextFromAddress(form, False, mServer.Port)
                 LogIn(form, "Martin Claire (1002)", "0000")
                 Assert.Equal("fraStepDefaultPassword", ShownStep(form))
                 form.txtNewPassword.Text = "1357"
@@ -78,7 +63,7 @@ Public Class PhoneStepTests
         Assert.True(RunMain(
             Sub()
                 Dim form As frmWizard = frmWizard.DefInstance
-                ConnectToStandIn(form)
+                NextFromAddress(form, False, mServer.Port)
                 For attempt As Integer = 1 To 3
                     LogIn(form, "Leroy Paul (1003)", "0000")
                 Next

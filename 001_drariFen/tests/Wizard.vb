@@ -114,6 +114,23 @@ Friend Module Wizard
         button.PerformClick()
     End Sub
 
+    ''' <summary>From the intro through the address step: PBX localhost, the secure box and port as given.</summary>
+    Public Sub NextFromAddress(ByVal form As frmWizard, ByVal secure As Boolean, ByVal port As Integer)
+        Click(form.cmdNavNext)
+        form.txtIPAddress.Text = "localhost"
+        form.ValidateChildren()
+        form.ConnectionModeCheckBox.Checked = secure
+        form.PortNumberCombo.Text = CStr(port)
+        Click(form.cmdNavNext)
+    End Sub
+
+    ''' <summary>On the phone step: the user list's entry and the password, then Next.</summary>
+    Public Sub LogIn(ByVal form As frmWizard, ByVal entry As String, ByVal password As String)
+        form.cmbPhoneNumber.Text = entry
+        form.txtPhonePassword.Text = password
+        Click(form.cmdNavNext)
+    End Sub
+
     ''' <summary>Starts drariFen.exe with the given arguments as its own process.</summary>
     Public Function StartProgram(ByVal arguments As String) As Diagnostics.Process
         Dim info As New Diagnostics.ProcessStartInfo("mono", """" & IO.Path.Combine(ProgramFolder, "drariFen.exe") & """ " & arguments)

@@ -68,6 +68,11 @@ Partial Friend Class frmWizard
 					Exit Function
 				Else
 					RetVal = UseCSSession
+					' A rejected session ends as a missing one: the user logs in at the phone step.
+					If RetVal = 3 Then
+						SetInfoByCS = RetVal
+						Exit Function
+					End If
 				End If
 			End If
 		Else
@@ -75,7 +80,7 @@ Partial Friend Class frmWizard
 			SetInfoByCS = 1
 			Exit Function
 		End If
-		' Only 1 stops here. The codes 3, 4 and 5 from UseCSSession go on to the property reads
+		' Only 1 stops here; 3 has returned above. The codes 4 and 5 from UseCSSession go on to the property reads
 		' below and are returned at the end, unless the TAPI check returns 6 or 7 first.
 		If (RetVal = 1) Then
 			SetInfoByCS = RetVal

@@ -94,9 +94,8 @@ Public Class CentralServicesTests
     End Sub
 
     <Fact>
-    Public Sub ARejectedSessionSendsAConfiguredUserToTheLogin()
+    Public Sub ARejectedSessionSendsTheUserToTheLogin()
         Using server As New StandIn
-            Registry.CurrentUser.CreateSubKey("Software\Lormevan\4902\Install").SetValue("IsWizConfigured", "-1")
             RunWithSession(server, "bogus0000", "1001",
                 Sub()
                     Dim form As frmWizard = frmWizard.DefInstance

@@ -119,14 +119,12 @@ namespace GallaRen
 
 		private delegate int Call();
 
-		/// <summary>Runs a call, turning its exceptions into error codes; a session id that the server rejects is forgotten.</summary>
-		private int Run(string name, Call call)
+		/// <summary>Runs a call, turning its exceptions into error codes.</summary>
+		private static int Run(string name, Call call)
 		{
 			try
 			{
 				int ret = call();
-				if (ret == RallarexError.REJ_BAD_SESSIONID)
-					m_sessionId = null;
 				RallarexTrace.Trace(name + " returned " + ret);
 				return ret;
 			}
@@ -247,29 +245,16 @@ namespace GallaRen
 			});
 		}
 
-		/// <summary>Reads the profile of the session's user; without a session, of the session user through the application call.</summary>
 		public int GetUserProperties()
 		{
-			if (m_sessionId == null && m_login == null)
+			if (m_sessionId == null)
 				return RallarexError.REJ_CS_SESSIONID_IS_NULL;
 			return Run("GetUserProperties", delegate
 			{
-				OxoServiceFactory factory = new OxoServiceFactory(m_version);
-				OXOuserProfileResult result;
-				if (m_sessionId == null)
-				{
-					OXOUserFromAppInvoke fromApp = factory.CreateOXOUserFromAppInvoke();
-					fromApp.app = m_app;
-					fromApp.loginName = m_login;
-					result = Service.getOXOUserProfileFromApp(fromApp);
-				}
-				else
-				{
-					getOXOuserProfileInvoke invoke = factory.CreategetOXOuserProfileInvoke();
-					invoke.sessionId = m_sessionId;
-					invoke.loginName = m_login;
-					result = Service.getOXOUserProfile(invoke);
-				}
+				getOXOuserProfileInvoke invoke = new OxoServiceFactory(m_version).CreategetOXOuserProfileInvoke();
+				invoke.sessionId = m_sessionId;
+				invoke.loginName = m_login;
+				OXOuserProfileResult result = Service.getOXOUserProfile(invoke);
 				if (result.status.code == RallarexError.TSA_SUCCESS)
 					m_userProfile = result.oxoUserProfile;
 				return result.status.code;
@@ -340,6 +325,9 @@ namespace GallaRen
 		{
 			object current = null;
 			int ret = ReadField(m_userProfile, name, asString, ref current);
+			// The voicemail options read as a number, but their field holds a structure.
+			if (ret == RallarexError.TSA_SUCCESS && !asString && !(m_userProfile.getFieldValue(name) is long))
+				ret = RallarexError.REJ_CS_PROPERTY_INCOMPATIBLE_TYPE;
 			if (ret == RallarexError.TSA_SUCCESS)
 				m_userProfile.setFieldValue(name, asString ? value : Convert.ToInt64(value));
 			return ret;

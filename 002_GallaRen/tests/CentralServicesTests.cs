@@ -54,6 +54,7 @@ namespace GallaRen.Tests
             Assert.Equal(0, m_client.ReadUserPropertyInt(CSUserData.PIMPHONY_PROFIL, ref number, ref availability));
             Assert.Equal(1, number);
             Assert.Equal(3, availability);
+            Assert.Equal(RallarexError.REJ_CS_PROPERTY_INCOMPATIBLE_TYPE, m_client.WriteUserPropertyInt(CSUserData.USER_VMAIL_NOTIF_OPT, 3));
             Assert.Equal(0, m_client.ReadUserPropertyInt(CSUserData.USER_VMAIL_NOTIF_OPT, ref number, ref availability));
             Assert.Equal(1 | 4, number);
             Assert.Equal(RallarexError.REJ_CS_PROPERTY_NAME_NOT_EXIST, m_client.ReadGlobalPropertyString("NoSuchProperty", ref text, ref availability));

@@ -87,6 +87,7 @@ namespace GallaRen
 			addMessageError(REJ_CS_PROXY_AUTHENTICATION_FAILED,						        "ERROR - ProxyAuthenticationFailed");
 			addMessageError(REJ_CS_CONNECTION_FAILED,								        "ERROR - ConnectionFailed");
 			addMessageError(REJ_CS_XML_PARSING_ERROR,				            			"ERROR - XmlParsingError");
+			addMessageError(REJ_CS_REMOTE_NODE_CONNECTION_FAILED,				            "ERROR - RemoteNodeConnectionFailed");
 			addMessageError(REJ_BAD_SESSIONID,						                        "ERROR - BadSessionId");
 
 		}
@@ -366,10 +367,18 @@ namespace GallaRen
         {
             get
             {
+                if (m_Instance == null)
+                {
+                    m_Instance = new RallarexTrace();
+                }
                 return m_Instance.m_strFileName;
             }
             set
             {
+                if (m_Instance == null)
+                {
+                    m_Instance = new RallarexTrace();
+                }
                 m_Instance.m_strFileName = value;
             }
         }

@@ -81,10 +81,12 @@ namespace GallaRen
 
 					XmlDocument doc = new XmlDocument();
 					doc.XmlResolver = null;
-					XmlTextReader reader = new XmlTextReader(fileName);
-					reader.DtdProcessing = DtdProcessing.Ignore;
-					reader.XmlResolver = null;
-					doc.Load(reader);
+					using (XmlTextReader reader = new XmlTextReader(fileName))
+					{
+						reader.DtdProcessing = DtdProcessing.Ignore;
+						reader.XmlResolver = null;
+						doc.Load(reader);
+					}
 						
 					XmlNodeList nodeList = doc.GetElementsByTagName("assemblySettings");
 

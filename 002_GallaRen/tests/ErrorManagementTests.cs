@@ -32,8 +32,9 @@ namespace GallaRen.Tests
         [Fact]
         public void TheTraceAppendsToItsFile()
         {
-            RallarexTrace.Trace("first");
+            RallarexTrace.m_Instance = null;
             string file = RallarexTrace.OutputFileName;
+            RallarexTrace.Trace("first");
             RallarexTrace.Trace(RallarexTrace.LEVEL_ERROR, "second line of the trace");
             Assert.Contains("]second line of the trace", File.ReadAllText(file));
         }

@@ -26,6 +26,8 @@ namespace GallaRen.Service
 
         public static bool operator ==(ServiceVersion lhs, ServiceVersion rhs)
         {
+            if ((object)lhs == null || (object)rhs == null)
+                return (object)lhs == (object)rhs;
             return lhs.m_value == rhs.m_value;
         }
 

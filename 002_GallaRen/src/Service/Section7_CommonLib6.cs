@@ -252,6 +252,11 @@ namespace GallaRen.OxoServiceWrapper
                 }
                 m_inner.GetType().GetField(OXO_NODES).SetValue(m_inner, nodes);
             }
+            else
+            {
+                FieldInfo field = m_inner.GetType().GetField(OXO_NODES);
+                field.SetValue(m_inner, Array.CreateInstance(field.FieldType.GetElementType(), 0));
+            }
         }
     }
 

@@ -236,7 +236,7 @@ Friend Class CRegSettings
         Dim winRegKey As Microsoft.Win32.RegistryKey
         Dim winRegSubKey As Microsoft.Win32.RegistryKey
         winRegKey = Nothing
-        convertWIN322NETRegistryKey(m_HKey, winRegKey)
+        convertWIN322NETRegistryKey(hKey, winRegKey)
         ' try to open the Software key for writing
         Try
             winRegSubKey = winRegKey.OpenSubKey(defMSubKey, True)
@@ -266,11 +266,12 @@ Friend Class CRegSettings
     End Function
 
     ''' <summary>
-    ''' Returns -1 when the root, subkey or value is missing. A stored text that CInt cannot
-    ''' convert throws, because the conversion is outside the Try.
+    ''' Returns Default_Renamed, or -1 without one, when the root, subkey or value is missing. A
+    ''' stored text that CInt cannot convert throws, because the conversion is outside the Try.
     ''' </summary>
     Public Function GetSettingLong(ByVal Section As String, ByVal Key As String, Optional ByVal Default_Renamed As String = "") As Integer
         Dim DefaultValue As Integer = -1
+        If Len(Default_Renamed) Then DefaultValue = CInt(Default_Renamed)
 
         Dim sSub As Microsoft.Win32.RegistryKey
         Dim rKey As Microsoft.Win32.RegistryKey = Nothing
@@ -278,7 +279,7 @@ Friend Class CRegSettings
         sSub = Nothing
         Try
             ' Failures while opening are swallowed and leave sSub as Nothing, which gives the
-            ' -1 result.
+            ' default.
             sSub = rKey.OpenSubKey(SubKey(Section), False)
             ' "*" means the default (unnamed) value
             If Key = "*" Then Key = vbNullString
@@ -286,7 +287,7 @@ Friend Class CRegSettings
         End Try
         If Not (sSub Is Nothing) Then
             ' With Option Strict Off, comparing against Nothing treats an empty string or a
-            ' numeric 0 as equal, so such a value also yields -1.
+            ' numeric 0 as equal, so such a value also yields the default.
             If sSub.GetValue(Key) <> Nothing Then
                 DefaultValue = CInt(sSub.GetValue(Key))
             End If

@@ -346,7 +346,7 @@ Module modwiz
         Try
             rKey = pK.OpenSubKey(sSubKeyRef, True)
             If Not (rKey Is Nothing) Then
-                rKey.DeleteSubKey(ValueTodelete)
+                rKey.DeleteValue(ValueTodelete)
                 RegDeleteOldValue = True
                 rKey.Close()
             End If
@@ -425,7 +425,7 @@ Module modwiz
             And rKey IsNot Nothing Then
 
                 strValueReturned = CType(rKey.GetValue(sSubKey), String)
-                If Not (strValueReturned Is Nothing) Then retOK = True 'value exist
+                retOK = Not (strValueReturned Is Nothing) 'value exist
             End If
 
             ' When the key is missing rKey is Nothing, this call throws, and the catch leaves
@@ -484,6 +484,7 @@ Module modwiz
             rKey = pK.CreateSubKey(sNewKeyName)
             If Not (rKey Is Nothing) Then
                 rKey.SetValue(strValueName, strValue)
+                rKey.Close()
             End If
         Catch ex As Exception
             If Not (rKey Is Nothing) Then

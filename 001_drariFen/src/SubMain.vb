@@ -155,13 +155,13 @@ Module SubMain
                                     Case "-c"
                                         ' &H80000002 is HKEY_LOCAL_MACHINE. The two tokens after
                                         ' "-c" are taken as the switch name and the provider IP
-                                        ' address, and a blank token leaves its value unchanged.
+                                        ' address, and a blank or missing token leaves its value unchanged.
                                         If cWizReg.IsUserAdmin(&H80000002, "TSpi_CSTA", "") = True Then
-                                            If Len(Trim(m_SubArgs(i + 1))) > 0 Then
+                                            If iCmdCount >= i + 1 AndAlso Len(Trim(m_SubArgs(i + 1))) > 0 Then
                                                 SetRegValue(&H80000002, "Software\Lormevan\TSpi_CSTA", "SwitchName", m_SubArgs(i + 1))
                                             End If
 
-                                            If Len(Trim(m_SubArgs(i + 2))) > 0 Then
+                                            If iCmdCount >= i + 2 AndAlso Len(Trim(m_SubArgs(i + 2))) > 0 Then
                                                 SetRegValue(&H80000002, "Software\Lormevan\TSpi_CSTA\Provider", "IpAddress", m_SubArgs(i + 2))
                                             End If
                                         End If
@@ -476,6 +476,7 @@ Module SubMain
                     Trace.WriteLine("Main failed: " & ex.Message)
                     'Some exception happened.. continue and show the menu and listen for events from CentralServices
                     Application.Run(frmWizard.DefInstance)
+                    GC.KeepAlive(hMutex)
                     Return
                 End Try
 
@@ -485,6 +486,8 @@ Module SubMain
                     frmWizard.DefInstance.Visible = False
                 End If
                 Application.Run(frmWizard.DefInstance)
+                ' The mutex is held until the wizard ends.
+                GC.KeepAlive(hMutex)
             End If
         End If
 
@@ -576,7 +579,8 @@ Module SubMain
                 ' underscore, so IndexOf returns -1 and the name is written at position 0.
                 shortcutFile = f.OpenTextFile(audioFile, IOMode.ForReading, True, Tristate.TristateFalse)
 
-                Dim fileContent As String = shortcutFile.ReadAll
+                Dim fileContent As String = ""
+                If Not shortcutFile.AtEndOfStream Then fileContent = shortcutFile.ReadAll
 
                 Dim i As Integer
                 shortcutFile.Close()

@@ -337,17 +337,19 @@ Public Class cCentralServices
             hr = oAocCs.ReadUserPropertyInt(CSUserData.USER_RIGHTS, rights, b)
             ' Only the exact string "1" sets bit 1 of the rights. Any other value, including a
             ' missing one, clears it. For example, 6 becomes 7 when the value is "1", and 7
-            ' becomes 6 otherwise.
-            Dim mystrhttps As String = myreg.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSHttps", "")
-            If (mystrhttps = "1") Then
-                rights = rights Or 1L   ' Set https capability
-            Else
-                rights = rights And (Not 1L)   ' reset https capability
+            ' becomes 6 otherwise. When the read fails, the rights are left unwritten.
+            If (hr = 0) Then
+                Dim mystrhttps As String = myreg.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSHttps", "")
+                If (mystrhttps = "1") Then
+                    rights = rights Or 1L   ' Set https capability
+                Else
+                    rights = rights And (Not 1L)   ' reset https capability
+                End If
+                hr = oAocCs.WriteUserPropertyInt(CSUserData.USER_RIGHTS, rights)
             End If
-            hr = oAocCs.WriteUserPropertyInt(CSUserData.USER_RIGHTS, rights)
 
-            ' The commit runs only when the rights write succeeded, so the profile, topology,
-            ' version and state writes stay uncommitted otherwise.
+            ' The commit runs only when the rights were read and written, so the profile,
+            ' topology, version and state writes stay uncommitted otherwise.
             If (hr = 0) Then
                 hr = oAocCs.CommitUserProperties()
             End If
@@ -574,20 +576,18 @@ Public Class cCSProperty
     Protected Sub SaveReg(ByVal valdata As Object)
 
         Try
-            Dim rk As RegistryKey
-            rk = Registry.CurrentUser.CreateSubKey(mvarRegKey)
-            rk.SetValue(mvarRegValue, valdata)
-            rk.Close()
+            Using rk As RegistryKey = Registry.CurrentUser.CreateSubKey(mvarRegKey)
+                rk.SetValue(mvarRegValue, valdata)
+            End Using
         Catch ex As Exception
         End Try
 
     End Sub
     Sub SaveReg()
         Try
-            Dim rk As RegistryKey
-            rk = Registry.CurrentUser.CreateSubKey(mvarRegKey)
-            rk.SetValue(mvarRegValue, mvarRegValueData)
-            rk.Close()
+            Using rk As RegistryKey = Registry.CurrentUser.CreateSubKey(mvarRegKey)
+                rk.SetValue(mvarRegValue, mvarRegValueData)
+            End Using
         Catch ex As Exception
         End Try
 
@@ -599,10 +599,11 @@ Public Class cCSProperty
     ''' </summary>
     Function DelReg() As Boolean
         Try
-            Dim rk As RegistryKey = Registry.CurrentUser.CreateSubKey(mvarRegKey)
-            If rk IsNot Nothing Then
-                rk.DeleteValue(mvarRegValue)
-            End If
+            Using rk As RegistryKey = Registry.CurrentUser.CreateSubKey(mvarRegKey)
+                If rk IsNot Nothing Then
+                    rk.DeleteValue(mvarRegValue)
+                End If
+            End Using
             DelReg = True
         Catch ex As Exception
             DelReg = False

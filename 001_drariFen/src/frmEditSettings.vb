@@ -81,12 +81,12 @@ Partial Friend Class frmEditSettings
 
         If Not mvarResObj Is Nothing Then
             Call mvarResObj.RefreshForm(Me)
-        End If
 
-        If gbIsVOIP Then
-            Me.Text = mvarResObj.GetString("#01036#VoIP board selection")
-        Else
-            Me.Text = mvarResObj.GetString("#01047#PBX selection")
+            If gbIsVOIP Then
+                Me.Text = mvarResObj.GetString("#01036#VoIP board selection")
+            Else
+                Me.Text = mvarResObj.GetString("#01047#PBX selection")
+            End If
         End If
     End Sub
 End Class

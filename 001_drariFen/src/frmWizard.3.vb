@@ -442,7 +442,7 @@ ERR_PROC:
                     If nRet = 0 Then
                         ' If no error, goto next step
                         mvarPhoneSetPassword = txtNewPassword.Text
-                        mvarbRememberPassword = chkRememberPassword.Checked
+                        mvarbRememberPassword = chkRememberNewPassword.Checked
                         getNextStep = 5
                     Else ' OTS func return an error
                         ' On Error inform the user
@@ -588,6 +588,7 @@ ERR_PROC:
                         txtIPAddress.Enabled = False
                         txtIPAddress.BackColor = System.Drawing.SystemColors.ActiveBorder
                         cmdIpDetect.Visible = True
+                        cmdIpDetect.Enabled = False
 
                     End If
 

@@ -110,10 +110,10 @@ PROC_ERR:
         On Error Resume Next
 
         ' Only direct children of the form are visited, so controls inside containers keep their
-        ' font. Each font is rebuilt from its own settings, including its own GdiCharSet.
+        ' font. Each font is rebuilt from its own settings with the charset of the language.
         For Each ctl In frm.Controls
             fFormStd = ctl.Font
-            fFormStd = New System.Drawing.Font(fFormStd.Name, fFormStd.Size, fFormStd.Style, fFormStd.Unit, fFormStd.GdiCharSet)
+            fFormStd = New System.Drawing.Font(fFormStd.Name, fFormStd.Size, fFormStd.Style, fFormStd.Unit, mFontChartset)
             ctl.Font = fFormStd
         Next ctl
 
@@ -125,7 +125,7 @@ PROC_ERR:
         On Error Resume Next
 
         fFormStd = ctl.Font
-        fFormStd = New System.Drawing.Font(fFormStd.Name, fFormStd.Size, fFormStd.Style, fFormStd.Unit, fFormStd.GdiCharSet)
+        fFormStd = New System.Drawing.Font(fFormStd.Name, fFormStd.Size, fFormStd.Style, fFormStd.Unit, mFontChartset)
         ctl.Font = fFormStd
     End Sub
 	

@@ -44,7 +44,7 @@ Module mLibApi32
 	' ##ModelId=3A085925034E
 	Public Declare Function RegCloseKey Lib "advapi32"  Alias "RegCloseKey"(ByVal hKey As Integer) As Integer
 	
-	Public Declare Function SendMessage Lib "user32"  Alias "SendMessageA"(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Object) As Integer
+	Public Declare Function SendMessage Lib "user32"  Alias "SendMessageA"(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 	
 	
 	Private Structure SECURITY_ATTRIBUTES

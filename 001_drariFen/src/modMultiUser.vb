@@ -71,18 +71,18 @@ Module modMultiUser
 	
 	Structure SECURITY_ATTRIBUTES
 		Dim nLength As Integer
-		Dim lpSecurityDescriptor As Integer
+		Dim lpSecurityDescriptor As IntPtr
 		Dim bInheritHandle As Integer
 	End Structure
 	
 	Structure SECURITY_DESCRIPTOR
 		Dim Revision As Byte
 		Dim Sbz1 As Byte
-		Dim Control As Integer
-		Dim Owner As Integer
-		Dim Group As Integer
-		Dim sACL As ACL
-		Dim Dacl As ACL
+		Dim Control As Short
+		Dim Owner As IntPtr
+		Dim Group As IntPtr
+		Dim sACL As IntPtr
+		Dim Dacl As IntPtr
 	End Structure
 	
 	Private Structure FILETIME
@@ -115,7 +115,7 @@ Module modMultiUser
 		NameServicePrincipal = 10
 	End Enum
 	
-	Public Declare Function OpenProcessToken Lib "advapi32.dll"  (ByVal ProcessHandle As IntPtr, ByVal DesiredAccess As Integer, ByVal TokenHandle As IntPtr) As Long
+	Public Declare Function OpenProcessToken Lib "advapi32.dll"  (ByVal ProcessHandle As IntPtr, ByVal DesiredAccess As Integer, ByRef TokenHandle As IntPtr) As Integer
 	Private Declare Auto Function CloseHandle Lib "kernel32" (ByVal ProcessHandle As IntPtr) As Integer
 	Public Declare Function GetUserNameApi Lib "advapi32.dll"  Alias "GetUserNameA"(ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
 	Public Declare Function InitializeSecurityDescriptor Lib "advapi32.dll" (ByRef pSecurityDescriptor As SECURITY_DESCRIPTOR, ByVal dwRevision As Integer) As Integer
@@ -403,12 +403,15 @@ PROC_ERR:
 		Dim SecurityAttr As SECURITY_ATTRIBUTES
 		Dim secuD As SECURITY_DESCRIPTOR
 		Dim SecurityAttributes As SECURITY_ATTRIBUTES
-		
+		Dim aAcl() As Byte = EveryoneModifyAcl()
+		' The access list and the descriptor stay pinned until the directory is created.
+		Dim hAcl As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(aAcl, System.Runtime.InteropServices.GCHandleType.Pinned)
+		Dim hSecuD As System.Runtime.InteropServices.GCHandle
 		
 		On Error GoTo PROC_ERR
 		
 		If Len(Dir(sPathName, FileAttribute.Directory)) = 0 Then
-			' Set Access Rights For All
+			' Set Access Rights For All: modify, but no change of permissions or owner
 			If Not bPrivateFiles Then
 				SecurityAttr.nLength = System.Runtime.InteropServices.Marshal.SizeOf(SecurityAttr)
 				SecurityAttr.bInheritHandle = True
@@ -417,16 +420,17 @@ PROC_ERR:
 					LogError(MODULE_NAME & "MakeDir", Nothing, "InitializeSecurityDescriptor : Unable to Initialize New Security Descriptor for File : " & sPathName, "")
 				Else
 					
-					ret = SetSecurityDescriptorDaclNull(secuD, True, 0, False)
+					ret = SetSecurityDescriptorDacl(secuD, True, aAcl(0), False)
 					If ret = 0 Then
-						LogError(MODULE_NAME & "MakeDir", Nothing, "SetSecurityDescriptorDaclNullUnable to Set NULL DACL to Security Descriptor for File : " & sPathName, "")
+						LogError(MODULE_NAME & "MakeDir", Nothing, "SetSecurityDescriptorDacl : Unable to Set DACL to Security Descriptor for File : " & sPathName, "")
 						
 					Else
-						SecurityAttr.lpSecurityDescriptor = VarPtr(secuD)
+						hSecuD = System.Runtime.InteropServices.GCHandle.Alloc(secuD, System.Runtime.InteropServices.GCHandleType.Pinned)
+						SecurityAttr.lpSecurityDescriptor = hSecuD.AddrOfPinnedObject
 					End If
 				End If
 			End If
-			If SecurityAttr.lpSecurityDescriptor Then
+			If SecurityAttr.lpSecurityDescriptor <> IntPtr.Zero Then
 				ret = CreateDirectory(sPathName, SecurityAttr)
 			Else
 				ret = CreateDirectoryNull(sPathName, SecurityAttributes)
@@ -437,6 +441,8 @@ PROC_ERR:
 		End If
 		
 PROC_EXIT: 
+		If hSecuD.IsAllocated Then hSecuD.Free()
+		hAcl.Free()
 		Exit Sub
 		
 PROC_ERR: 
@@ -449,6 +455,7 @@ PROC_ERR:
 		Dim ret As Integer
 		Dim sTextLog As String
 		Dim oSecurityDesc As SECURITY_DESCRIPTOR
+		Dim aAcl() As Byte = EveryoneModifyAcl()
 		
 		If bPrivateFiles Then Exit Function
 		
@@ -459,21 +466,37 @@ PROC_ERR:
 			Exit Function
 		End If
 		
-		ret = SetSecurityDescriptorDaclNull(oSecurityDesc, 1, 0, False)
+		' The access list stays pinned while the descriptor points to it.
+		Dim hAcl As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(aAcl, System.Runtime.InteropServices.GCHandleType.Pinned)
+		ret = SetSecurityDescriptorDacl(oSecurityDesc, 1, aAcl(0), False)
 		If ret = 0 Then
-			LogError(MODULE_NAME & "SetFileEveryoneAccess", Nothing, "SetSecurityDescriptorDaclNull - Unable to Set NULL DACL to Security Descriptor for File : " & sFileName, "")
+			hAcl.Free()
+			LogError(MODULE_NAME & "SetFileEveryoneAccess", Nothing, "SetSecurityDescriptorDacl - Unable to Set DACL to Security Descriptor for File : " & sFileName, "")
 			SetFileEveryoneAccess = -2
 			Exit Function
 		End If
 		
 		ret = SetFileSecurity(sFileName, DACL_SECURITY_INFORMATION, oSecurityDesc)
+		hAcl.Free()
 		If ret = False Then
 			SetFileEveryoneAccess = Err.LastDllError()
 			LogError(MODULE_NAME & "SetFileEveryoneAccess", Nothing, "SetFileSecurity - Unable to Set New Security Descriptor to File : " & sFileName, "")
 		Else
-			sTextLog = "Everyone FullControl Set on File: " & sFileName
+			sTextLog = "Everyone Modify Set on File: " & sFileName
 			Call MsgInform(sTextLog)
 		End If
+	End Function
+	
+	''' <summary>
+	''' The access list given to the shared data: Everyone may read, write and delete, inherited
+	''' by what a folder holds, but may not change the permissions or the owner.
+	''' </summary>
+	Private Function EveryoneModifyAcl() As Byte()
+		Dim oDacl As New System.Security.AccessControl.DiscretionaryAcl(True, False, 1)
+		oDacl.AddAccess(System.Security.AccessControl.AccessControlType.Allow, New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing), System.Security.AccessControl.FileSystemRights.Modify Or System.Security.AccessControl.FileSystemRights.Synchronize, System.Security.AccessControl.InheritanceFlags.ContainerInherit Or System.Security.AccessControl.InheritanceFlags.ObjectInherit, System.Security.AccessControl.PropagationFlags.None)
+		Dim aAcl(oDacl.BinaryLength - 1) As Byte
+		oDacl.GetBinaryForm(aAcl, 0)
+		EveryoneModifyAcl = aAcl
 	End Function
 	
 	Public Sub MsgInform(ByRef strMsg As String)
@@ -727,16 +750,20 @@ PROC_ERR:
 		For	Each p As Process In procs
 			If curProcess.Id <> p.Id Then
 				If curProcess.ProcessName = p.ProcessName Then
-					If curProcess.MainModule.FileName = p.MainModule.FileName Then
-						If OpenProcessToken(p.Handle, TOKEN_QUERY, hToken) Then
-							Dim wi2 As WindowsIdentity = New WindowsIdentity(hToken)
-							ExistingInstance = True
-							SubMain.OpenIcon(p.MainWindowHandle.ToInt32)
-							SetForegroundWindow(p.MainWindowHandle.ToInt32)
-							CloseHandle(hToken)
+					' Another user's process cannot be opened: it is not this user's instance.
+					Try
+						If curProcess.MainModule.FileName = p.MainModule.FileName Then
+							If OpenProcessToken(p.Handle, TOKEN_QUERY, hToken) Then
+								Dim wi2 As WindowsIdentity = New WindowsIdentity(hToken)
+								ExistingInstance = True
+								SubMain.OpenIcon(p.MainWindowHandle.ToInt32)
+								SetForegroundWindow(p.MainWindowHandle.ToInt32)
+								CloseHandle(hToken)
+							End If
 						End If
-					End If
-					End
+					Catch ex As System.ComponentModel.Win32Exception
+					End Try
+					If ExistingInstance Then Exit For
 				End If
 			End If
 		Next p

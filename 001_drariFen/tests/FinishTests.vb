@@ -157,6 +157,10 @@ Public Class FinishTests
     <Fact>
     Public Sub InAdminModeTheSwitchAndPreferredLinesAreWrittenForTheMachine()
         SetLocation("1", 44, "9", "00")
+        Using provider As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Lormevan\TSpi_CSTA\Provider")
+            provider.SetValue("EdnIP", "1003")
+            provider.SetValue("IPKey", "1")
+        End Using
         ' As Main does for "-a".
         bAdminMode = True
         Try
@@ -170,6 +174,7 @@ Public Class FinishTests
             bAdminMode = False
         End Try
         Assert.Equal("localhost", ReadValue(Registry.LocalMachine, "Software\Lormevan\TSpi_CSTA", "SwitchName"))
+        Assert.Null(ReadValue(Registry.LocalMachine, "Software\Lormevan\TSpi_CSTA\Provider", "IPKey"))
         Assert.NotNull(Registry.LocalMachine.OpenSubKey("Software\Lormevan\TSpi_CSTA\PreferredEDNs\1001"))
         Assert.Null(Setting("Lormevan\TSpi_CSTA", "SwitchName"))
         Assert.Equal("localhost", Setting("Lormevan\4902\AOCPhone\Settings", "CSIpAddress"))

@@ -33,6 +33,8 @@ Public Class FirstRunTests
         Assert.Equal("0", Setting("4902\AOCPhone\Settings", "CSUse"))
         Assert.Equal("0", Setting("4902\Install", "ProductProfil"))
         Assert.Equal("-1", Setting("4902\Install", "IsWizConfigured"))
+        ' No telephony location was current, so the save made one.
+        Assert.Equal(1, ReadValue(Registry.LocalMachine, "Software\Microsoft\Windows\CurrentVersion\Telephony\Locations", "CurrentID"))
     End Sub
 
     <Fact>

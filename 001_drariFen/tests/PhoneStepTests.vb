@@ -51,8 +51,10 @@ Public Class PhoneStepTests
                 Assert.Equal("fraStepDefaultPassword", ShownStep(form))
                 form.txtNewPassword.Text = "2468"
                 form.txtConfirmPassword.Text = "2468"
+                form.chkRememberNewPassword.Checked = False
                 Click(form.cmdNavNext)
                 Assert.Equal("fraStepProfile", ShownStep(form))
+                Assert.False(form.mvarbRememberPassword)
             End Sub))
         Assert.Equal({"The new password and the confirmed password must be identical", "Password must be numerical"}, messages.ToArray())
         Assert.Contains("<Password>2468</Password>", mServer.Data)

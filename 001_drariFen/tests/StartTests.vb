@@ -7,7 +7,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub StartOpensTheIntroStepWithTheWizardTextsAndCopiesTheMachineSettings()
-        Registry.LocalMachine.CreateSubKey("Software\Lormevan\4902\Install").SetValue("lang", "3")
+        Registry.LocalMachine.CreateSubKey("Software\Lormevan\4902\Install").SetValue("lang", "4")
         Registry.LocalMachine.CreateSubKey("Software\Lormevan\4902\Install").SetValue("Help", "1")
         Dim ran As Boolean = RunMain(
             Sub()
@@ -18,9 +18,11 @@ Public Class StartTests
                 Assert.StartsWith("Welcome to the PIMphony Configuration Wizard", form._lblStep_0.Text)
                 Assert.Equal({"Basic", "Pro", "Team", "Operator"}, {form._OptionProfile_0.Text, form._OptionProfile_1.Text, form._OptionProfile_2.Text, form._OptionProfile_3.Text})
                 Assert.False(form.cmdNavBack.Enabled)
+                ' The built-in language list gives Hungarian the charset 238.
+                Assert.Equal(238, CInt(form.fraStepDefaultPassword.Font.GdiCharSet))
             End Sub)
         Assert.True(ran)
-        Assert.Equal("3", ReadValue(Registry.CurrentUser, "Software\Lormevan\4902\AOCPhone\Settings", "lang"))
+        Assert.Equal("4", ReadValue(Registry.CurrentUser, "Software\Lormevan\4902\AOCPhone\Settings", "lang"))
         Assert.Equal("1", ReadValue(Registry.CurrentUser, "Software\Lormevan\4902\AOCPhone\Settings", "Help"))
     End Sub
 

@@ -38,6 +38,12 @@ Namespace Scripting
             mWriter = writer
         End Sub
 
+        Public ReadOnly Property AtEndOfStream As Boolean
+            Get
+                Return mReader.EndOfStream
+            End Get
+        End Property
+
         Public Function ReadAll() As String
             Return mReader.ReadToEnd()
         End Function

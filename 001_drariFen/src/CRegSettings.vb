@@ -195,12 +195,14 @@ Friend Class CRegSettings
         If Len(Key) Then
             winRegSubKey = resKey.OpenSubKey(SubKey(Section), True)
             If Key = "*" Then Key = vbNullString
-            winRegSubKey.DeleteValue(Key)
-            winRegSubKey.Close()
+            Using winRegSubKey
+                winRegSubKey.DeleteValue(Key)
+            End Using
         Else
             winRegKey = resKey.OpenSubKey(SubKey(""), True)
-            winRegKey.DeleteValue(Section)
-            winRegKey.Close()
+            Using winRegKey
+                winRegKey.DeleteValue(Section)
+            End Using
         End If
         Return True
     End Function
@@ -221,12 +223,14 @@ Friend Class CRegSettings
         If Len(Key) Then
             winRegSubKey = resKey.OpenSubKey(SubKey(Section), True)
             If Key = "*" Then Key = vbNullString
-            winRegSubKey.DeleteValue(Key)
-            winRegSubKey.Close()
+            Using winRegSubKey
+                winRegSubKey.DeleteValue(Key)
+            End Using
         Else
             winRegKey = resKey.OpenSubKey(SubKey(""), True)
-            winRegKey.DeleteValue(Section)
-            winRegKey.Close()
+            Using winRegKey
+                winRegKey.DeleteValue(Section)
+            End Using
         End If
         Return ret = ERROR_SUCCESS
     End Function

@@ -71,8 +71,9 @@ Module mLibApi32
             If Not objReg Is Nothing Then
                 ' Non-string values go through late-bound conversion. A failed conversion leaves
                 ' the empty string.
-                KeyVal = objReg.GetValue(SubKeyRef)
-                objReg.Close()
+                Using objReg
+                    KeyVal = objReg.GetValue(SubKeyRef)
+                End Using
 
             End If
         Catch ex As Exception

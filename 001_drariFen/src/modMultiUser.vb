@@ -403,10 +403,9 @@ PROC_ERR:
 		Dim SecurityAttr As SECURITY_ATTRIBUTES
 		Dim secuD As SECURITY_DESCRIPTOR
 		Dim SecurityAttributes As SECURITY_ATTRIBUTES
-		Dim aAcl() As Byte = EveryoneModifyAcl()
+		Dim aAcl() As Byte
 		' The access list and the descriptor stay pinned until the directory is created.
-		Dim hAcl As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(aAcl, System.Runtime.InteropServices.GCHandleType.Pinned)
-		Dim hSecuD As System.Runtime.InteropServices.GCHandle
+		Dim hAcl, hSecuD As System.Runtime.InteropServices.GCHandle
 		
 		On Error GoTo PROC_ERR
 		
@@ -415,6 +414,8 @@ PROC_ERR:
 			If Not bPrivateFiles Then
 				SecurityAttr.nLength = System.Runtime.InteropServices.Marshal.SizeOf(SecurityAttr)
 				SecurityAttr.bInheritHandle = True
+				aAcl = EveryoneModifyAcl()
+				hAcl = System.Runtime.InteropServices.GCHandle.Alloc(aAcl, System.Runtime.InteropServices.GCHandleType.Pinned)
 				ret = InitializeSecurityDescriptor(secuD, SECURITY_DESCRIPTOR_REVISION)
 				If ret = 0 Then
 					LogError(MODULE_NAME & "MakeDir", Nothing, "InitializeSecurityDescriptor : Unable to Initialize New Security Descriptor for File : " & sPathName, "")
@@ -442,7 +443,7 @@ PROC_ERR:
 		
 PROC_EXIT: 
 		If hSecuD.IsAllocated Then hSecuD.Free()
-		hAcl.Free()
+		If hAcl.IsAllocated Then hAcl.Free()
 		Exit Sub
 		
 PROC_ERR: 
@@ -455,7 +456,6 @@ PROC_ERR:
 		Dim ret As Integer
 		Dim sTextLog As String
 		Dim oSecurityDesc As SECURITY_DESCRIPTOR
-		Dim aAcl() As Byte = EveryoneModifyAcl()
 		
 		If bPrivateFiles Then Exit Function
 		
@@ -467,6 +467,7 @@ PROC_ERR:
 		End If
 		
 		' The access list stays pinned while the descriptor points to it.
+		Dim aAcl() As Byte = EveryoneModifyAcl()
 		Dim hAcl As System.Runtime.InteropServices.GCHandle = System.Runtime.InteropServices.GCHandle.Alloc(aAcl, System.Runtime.InteropServices.GCHandleType.Pinned)
 		ret = SetSecurityDescriptorDacl(oSecurityDesc, 1, aAcl(0), False)
 		If ret = 0 Then

@@ -42,13 +42,12 @@ Friend Class CRegSettings
     Private Const REG_SZ As Short = 1 ' Unicode nul terminated string
 
     ''' <summary>
-    ''' Win32 predefined root handles. HKEY_CURRENT_USER is written as -2147483647, which is
-    ''' &amp;H80000001 as a signed Integer, so the seven values run in ascending order from
+    ''' Win32 predefined root handles. The seven values run in ascending order from
     ''' &amp;H80000000 to &amp;H80000006.
     ''' </summary>
     Enum CST_HKEY
         HKEY_CLASSES_ROOT = &H80000000
-        HKEY_CURRENT_USER = -2147483647
+        HKEY_CURRENT_USER = &H80000001
         HKEY_LOCAL_MACHINE = &H80000002
         HKEY_USERS = &H80000003
         HKEY_PERFORMANCE_DATA = &H80000004

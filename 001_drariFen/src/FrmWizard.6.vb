@@ -150,9 +150,9 @@ Partial Friend Class frmWizard
 				If oCentralServices.MyUserPIMphonyType.Value = cAcdImp.PIMphonyType.SIP_PIMphony Then
 					DefInstance.mvarbIsPhoneSet = False
 					If oCentralServices.MyUserMacAddress.Value.Length > 0 Then
-						oRegObj.SaveSettingToHKey(&H80000001, "Lormevan UASig", "Global", "MAC Address", oCentralServices.MyUserMacAddress.Value)
+						oRegObj.SaveSettingToHKey(HKEY_CURRENT_USER, "Lormevan UASig", "Global", "MAC Address", oCentralServices.MyUserMacAddress.Value)
 					Else
-						oRegObj.DeleteKey(&H80000001, "Lormevan UASig", "Global", "MAC Address")
+						oRegObj.DeleteKey(HKEY_CURRENT_USER, "Lormevan UASig", "Global", "MAC Address")
 					End If
 				Else
 					DefInstance.mvarbIsPhoneSet = True
@@ -258,9 +258,9 @@ WError:
 				If oCentralServices.MyUserPIMphonyType.Value = cAcdImp.PIMphonyType.SIP_PIMphony Then
 					DefInstance.mvarbIsPhoneSet = False ' SIP user must enter password
 					If oCentralServices.MyUserMacAddress.Value.Length > 0 Then
-						oRegObj.SaveSettingToHKey(&H80000001, "Lormevan UASig", "Global", "MAC Address", oCentralServices.MyUserMacAddress.Value)
+						oRegObj.SaveSettingToHKey(HKEY_CURRENT_USER, "Lormevan UASig", "Global", "MAC Address", oCentralServices.MyUserMacAddress.Value)
 					Else
-						oRegObj.DeleteKey(&H80000001, "Lormevan UASig", "Global", "MAC Address")
+						oRegObj.DeleteKey(HKEY_CURRENT_USER, "Lormevan UASig", "Global", "MAC Address")
 					End If
 				ElseIf oCentralServices.MyUserPIMphonyType.Value = cAcdImp.PIMphonyType.ximpact Then
 					DefInstance.mvarbIsPhoneSet = True ' 9620 set still not in password authentication phase
@@ -404,7 +404,7 @@ WError:
 		' HKEY_LOCAL_MACHINE. AppName and Company are put back right after.
 		oRegObj.Company = "Microsoft"
 		'look for install property
-		RetVal = oRegObj.GetSettingLongFromHKey(&H80000002, "Windows", "CurrentVersion\Telephony\Locations", "CurrentID", "0")
+		RetVal = oRegObj.GetSettingLongFromHKey(HKEY_LOCAL_MACHINE, "Windows", "CurrentVersion\Telephony\Locations", "CurrentID", "0")
 		oRegObj.AppName = AppName
 		oRegObj.Company = Company
 		
@@ -451,7 +451,7 @@ Error_Renamed:
 		' StepStack holds the visited steps, and Back returns to the last one. initStep gets 1 on
 		' Back and 2 on Next.
 		Dim ostepID As Short = StepStack.Pop()
-		initStep(ostepID, 1)
+		initStep(ostepID, DIR_BACK)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		Exit Sub
 Error_Renamed: 	
@@ -466,7 +466,7 @@ Error_Renamed:
 		Dim nNextStep As Short
 		
 		nNextStep = getNextStep(mnCurStep)
-		initStep(nNextStep, 2)
+		initStep(nNextStep, DIR_NEXT)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		Exit Sub
 Error_Renamed: 	
@@ -510,7 +510,7 @@ Error_Renamed:
 		RetVal = True 'all is OK
 		' An empty SwitchName means nothing is configured yet, so the function returns False
 		' without contacting central services.
-		mvarCSTAIPAdd = oRegObj.GetSettingFromHKey(&H80000001, "TSpi_CSTA", "", "SwitchName", "")
+		mvarCSTAIPAdd = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "TSpi_CSTA", "", "SwitchName", "")
 		If (mvarCSTAIPAdd = vbNullString) Then
 			CheckConfig = False
 			Exit Function
@@ -570,7 +570,7 @@ Error_Renamed:
 		
 		' Compare PimphonyType
 		PimphonyType = oCentralServices.MyUserPIMphonyType.Value
-		RegPimphonyType = CInt(Val(oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "Settings", oCentralServices.MyUserPIMphonyType.RegValue, "")))
+		RegPimphonyType = CInt(Val(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", oCentralServices.MyUserPIMphonyType.RegValue, "")))
 		
 		If (PimphonyType <> RegPimphonyType) Then
 			RetVal = False
@@ -578,7 +578,7 @@ Error_Renamed:
 		End If
 		
 		' Compare MAC address
-		RegMacAddress = oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "Settings", oCentralServices.MyUserMacAddress.RegValue, "")
+		RegMacAddress = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", oCentralServices.MyUserMacAddress.RegValue, "")
 		' The MAC addresses are compared after trimming both sides. The EDN below is compared
 		' untrimmed.
 		If (Trim(oCentralServices.MyUserMacAddress.Value) <> Trim(RegMacAddress)) Then
@@ -625,10 +625,10 @@ Error_Renamed:
 			' If Aoc try to use it's preferred line value can cause the user to be logged out from Pimphony
 			' Read the preferred line from the StartLastSet.
 			'----------------------------------------------------------------------------------------------
-			ReadKey = oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCDial", "Preference", "Preferred Line", "")
+			ReadKey = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCDial", "Preference", "Preferred Line", "")
 			
 			If Len(ReadKey) = 0 Then
-				ReadKey = oRegObj.GetSettingFromHKey(&H80000002, "4902\AOCDial", "Preference", "Preferred Line", "")
+				ReadKey = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902\AOCDial", "Preference", "Preferred Line", "")
 				If Len(ReadKey) <> 0 Then
 					FoundInCommon = True
 				End If
@@ -772,12 +772,12 @@ Error_Renamed:
 	Private Function ReadCSPortParam() As String
 		Dim PortNum As String
 		Dim RetVal As String
-		PortNum = Trim(oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "Settings", "CSPort", ""))
+		PortNum = Trim(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSPort", ""))
 		' An empty stored port is replaced by "0" and written back. The connection mode handler
 		' treats "0" as "use the first listed port".
 		If Len(PortNum) = 0 Then
 			RetVal = CStr(0)
-			oRegObj.SaveSettingToHKey(&H80000001, "4902\AOCPhone", "Settings", "CSPort", RetVal)
+			oRegObj.SaveSettingToHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSPort", RetVal)
 		Else
 			RetVal = PortNum
 		End If
@@ -790,7 +790,7 @@ Error_Renamed:
 	'------------------------------------------------------------------------
 	Private Function ReadCSIpAddressParam() As String
 		Dim RetVal As String
-		RetVal = oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "Settings", "CSIpAddress", "")
+		RetVal = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSIpAddress", "")
 		If Len(RetVal) = 0 Then
 			RetVal = mvarCSTAIPAdd
 		End If
@@ -804,12 +804,12 @@ Error_Renamed:
 	Private Function ReadCSHttpsParam() As Boolean
 		Dim RetVal As Boolean
 		Dim ReadKey As String
-		ReadKey = Trim(oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "Settings", "CSHttps", "0"))
+		ReadKey = Trim(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSHttps", "0"))
 		If Len(ReadKey) <> 0 Then
 			RetVal = (ReadKey = "1")
 		Else
 			RetVal = False
-			oRegObj.SaveSettingToHKey(&H80000001, "4902\AOCPhone", "Settings", "CSHttps", CStr(RetVal))
+			oRegObj.SaveSettingToHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSHttps", CStr(RetVal))
 		End If
 		ReadCSHttpsParam = RetVal
 	End Function

@@ -153,16 +153,16 @@ Module SubMain
                                         ' be launched directly from Start-Run Menu box
                                         bAdminMode = True
                                     Case "-c"
-                                        ' &H80000002 is HKEY_LOCAL_MACHINE. The two tokens after
+                                        ' The two tokens after
                                         ' "-c" are taken as the switch name and the provider IP
                                         ' address, and a blank or missing token leaves its value unchanged.
-                                        If cWizReg.IsUserAdmin(&H80000002, "TSpi_CSTA", "") = True Then
+                                        If cWizReg.IsUserAdmin(HKEY_LOCAL_MACHINE, "TSpi_CSTA", "") = True Then
                                             If iCmdCount >= i + 1 AndAlso Len(Trim(m_SubArgs(i + 1))) > 0 Then
-                                                SetRegValue(&H80000002, "Software\Lormevan\TSpi_CSTA", "SwitchName", m_SubArgs(i + 1))
+                                                SetRegValue(HKEY_LOCAL_MACHINE, "Software\Lormevan\TSpi_CSTA", "SwitchName", m_SubArgs(i + 1))
                                             End If
 
                                             If iCmdCount >= i + 2 AndAlso Len(Trim(m_SubArgs(i + 2))) > 0 Then
-                                                SetRegValue(&H80000002, "Software\Lormevan\TSpi_CSTA\Provider", "IpAddress", m_SubArgs(i + 2))
+                                                SetRegValue(HKEY_LOCAL_MACHINE, "Software\Lormevan\TSpi_CSTA\Provider", "IpAddress", m_SubArgs(i + 2))
                                             End If
                                         End If
 
@@ -203,10 +203,10 @@ Module SubMain
                     ' SetPimConf4-1 is "0" when this user has never passed this step.
                     iCurrentProgId = CInt(cWizReg.GetSetting_Renamed("Install", "SetPimConf4-1", "0"))
                     If iCurrentProgId = 0 Then
-                        ' &H80000001 is HKEY_CURRENT_USER. The restore tool runs only when an
+                        ' The restore tool runs only when an
                         ' earlier configuration exists for this user, and Main waits for it to
                         ' finish.
-                        bIsKeyExist = IsKeyExist(&H80000001, "Software\Lormevan\4902\Install", "IsWizConfigured")
+                        bIsKeyExist = IsKeyExist(HKEY_CURRENT_USER, "Software\Lormevan\4902\Install", "IsWizConfigured")
                         If bIsKeyExist Then
                             sCmdLine = AppPath() & "\restpimconf4_0.exe"
                             If File.Exists(sCmdLine) Then
@@ -224,7 +224,7 @@ Module SubMain
                     CustomizationRead()
 
                     '---Is the Wizard configured
-                    result = (Val(Trim(cWizReg.GetSettingFromHKey(&H80000001, "4902", "Install", "IsWizConfigured", False))) <> 0)
+                    result = (Val(Trim(cWizReg.GetSettingFromHKey(HKEY_CURRENT_USER, "4902", "Install", "IsWizConfigured", False))) <> 0)
                     If Not result Then
                         ' -----------------------------------------------------------------------------------------------------------
                         ' USER CONF IS NOT SET, BUT ARE WE LOADED FROM A FILE..

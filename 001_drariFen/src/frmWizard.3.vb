@@ -194,20 +194,18 @@ ERR_PROC:
 
         mvarCCC = GetCCC()
 
-        ' &H80000001 = HKEY_CURRENT_USER
-        mvarbIsWizConfigured = CBool(Val(Trim(oRegObj.GetSettingFromHKey(&H80000001, "4902", "Install", "IsWizConfigured", CStr(False)))))
+        mvarbIsWizConfigured = CBool(Val(Trim(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902", "Install", "IsWizConfigured", CStr(False)))))
 
         ' Unlike the Val-based read above, CBool works on the raw text. A stored "1" or "True"
         ' converts, but text such as "abc" raises an exception, and Load has no error handler. The
         ' Val read turns the same "abc" into False instead.
-        mvarIPLANAutodetect = CBool(oRegObj.GetSettingFromHKey(&H80000001, "4902\DrariFen", "Settings", "IPLANAutodetect", CStr(True)))
+        mvarIPLANAutodetect = CBool(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\DrariFen", "Settings", "IPLANAutodetect", CStr(True)))
 
 
-        ' &H80000002 = HKEY_LOCAL_MACHINE
-        _OptionProfile_0.Text = oRegObj.GetSettingFromHKey(&H80000002, "4902", "Install", "BasicName", "Basic")
-        _OptionProfile_1.Text = oRegObj.GetSettingFromHKey(&H80000002, "4902", "Install", "ProName", "Pro")
-        _OptionProfile_2.Text = oRegObj.GetSettingFromHKey(&H80000002, "4902", "Install", "TeamName", "Team")
-        _OptionProfile_3.Text = oRegObj.GetSettingFromHKey(&H80000002, "4902", "Install", "OperatorName", "Operator")
+        _OptionProfile_0.Text = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "BasicName", "Basic")
+        _OptionProfile_1.Text = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "ProName", "Pro")
+        _OptionProfile_2.Text = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "TeamName", "Team")
+        _OptionProfile_3.Text = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "OperatorName", "Operator")
 
         ' Check if old Cs registry Langugage key exists
         Call TransitOldToNewIPEDN()
@@ -332,12 +330,12 @@ ERR_PROC:
             ' Runs on both outcomes above, including after the form has been closed, and moves the
             ' silent run on from the intro step.
             cmdNavNext_Click(Me, New System.EventArgs())
-            initStep(1, 2)
+            initStep(STEP_IP, DIR_NEXT)
 
 
         Else
 
-            initStep(0, 2)
+            initStep(STEP_INTRO, DIR_NEXT)
 
             ' If Call Servers launched (gsAocCSSessionId) window is not displayed, so 
             ' Update the windows with CS parameters
@@ -374,7 +372,7 @@ ERR_PROC:
         ' and the current parameters
         '---------------------------------------------------
         Select Case Currentstep
-            Case 0
+            Case STEP_INTRO
                 ' The switch address falls back first to the saved CSTA switch name, then to
                 ' GetProviderSwitchInfo. Each fallback runs only while the address is still blank.
                 If Len(Trim(mvarCSTAIPAdd)) = 0 Then
@@ -386,12 +384,12 @@ ERR_PROC:
                 End If
 
                 If gsAocCSSessionId Is Nothing Then
-                    getNextStep = 1
+                    getNextStep = STEP_IP
                 Else
                     getNextStep = SetInfoByCS()
                 End If
 
-            Case 1
+            Case STEP_IP
                 ' Verifi / complete the IP Address according to B-Link if necessary.
                 If Len(Trim(txtIPAddress.Text)) > 0 Then
                     mvarCSTAIPAdd = ReformatIPAddress(txtIPAddress.Text)
@@ -410,21 +408,21 @@ ERR_PROC:
                     frmWizard.DefInstance.mvarProfile = Trim(Str(2))
                 End If
 
-            Case 2
+            Case STEP_BAD_IP
                 ' A bad switch address skips the phone number and password steps and goes straight
                 ' to profile selection.
-                getNextStep = 5
-            Case 3
+                getNextStep = STEP_PROFILE
+            Case STEP_PHONE_NUMBER
                 getNextStep = LoginCS()
                 lbPhoneNumberMessage.Visible = True
-            Case 4
+            Case STEP_DEFAULT_PASSWORD
                 ' If we stay to the lastPhase
                 '-----------------------------
                 lbPhoneNumberMessage.Visible = True
                 ' The step stays at 4 unless the change succeeds. IsNumeric rejects an empty
                 ' string, so a blank new password fails the numeric check: "1234" passes, "12a4"
                 ' does not.
-                getNextStep = 4
+                getNextStep = STEP_DEFAULT_PASSWORD
 
                 '-----------------------------
                 ' if the PhoneSet password has changed
@@ -443,13 +441,13 @@ ERR_PROC:
                         ' If no error, goto next step
                         mvarPhoneSetPassword = txtNewPassword.Text
                         mvarbRememberPassword = chkRememberNewPassword.Checked
-                        getNextStep = 5
+                        getNextStep = STEP_PROFILE
                     Else ' OTS func return an error
                         ' On Error inform the user
                         MsgBox(mvarPhoneResObj.GetString("#06158#Password Configuration failed"), MsgBoxStyle.Exclamation, Me.Text)
                     End If
                 End If
-            Case 5
+            Case STEP_PROFILE
                 ' When no option is checked, mvarProfile keeps its previous value.
                 If _OptionProfile_0.Checked Then
                     mvarProfile = CStr(0)
@@ -460,9 +458,9 @@ ERR_PROC:
                 ElseIf _OptionProfile_3.Checked Then
                     mvarProfile = CStr(3)
                 End If
-                getNextStep = 6
-            Case 6
-                getNextStep = 7
+                getNextStep = STEP_DIALING_PROPERTIES
+            Case STEP_DIALING_PROPERTIES
+                getNextStep = STEP_FINISH
         End Select
         ' An error inside a case leaves the result at -1, because the handler resumes past the
         ' failed assignment, so a failure falls back to the next step in order.
@@ -495,35 +493,35 @@ ERR_PROC:
         ' Display the current frame
         '----------------------------------
         Select Case nstep
-            Case 0
+            Case STEP_INTRO
                 fraStepIntro.Enabled = True
                 fraStepIntro.Visible = True
                 fraStepIntro.Left = 0
-            Case 1
+            Case STEP_IP
                 fraStepIP.Enabled = True
                 fraStepIP.Visible = True
                 fraStepIP.Left = 0
-            Case 2
+            Case STEP_BAD_IP
                 fraStepBadIP.Enabled = True
                 fraStepBadIP.Visible = True
                 fraStepBadIP.Left = 0
-            Case 3
+            Case STEP_PHONE_NUMBER
                 fraStepPhoneNumber.Enabled = True
                 fraStepPhoneNumber.Visible = True
                 fraStepPhoneNumber.Left = 0
-            Case 4
+            Case STEP_DEFAULT_PASSWORD
                 fraStepDefaultPassword.Enabled = True
                 fraStepDefaultPassword.Visible = True
                 fraStepDefaultPassword.Left = 0
-            Case 5
+            Case STEP_PROFILE
                 fraStepProfile.Enabled = True
                 fraStepProfile.Visible = True
                 fraStepProfile.Left = 0
-            Case 6
+            Case STEP_DIALING_PROPERTIES
                 fraStepDialingProperties.Enabled = True
                 fraStepDialingProperties.Visible = True
                 fraStepDialingProperties.Left = 0
-            Case 7
+            Case STEP_FINISH
                 fraStepFinish.Enabled = True
                 fraStepFinish.Visible = True
                 fraStepFinish.Left = 0
@@ -536,22 +534,22 @@ ERR_PROC:
         ' Load the current frame informations
         '--------------------------------------
         Select Case nstep
-            Case 0
+            Case STEP_INTRO
                 If Not mvarbIsProfileReadFromIni Then
                     mvarProfile = GetProductProfil()
                 End If
 
                 SetLabel(Me.lbIntro, True)
 
-            Case 2
+            Case STEP_BAD_IP
                 ModeRestreintTitre.Text = mvarPhoneResObj.GetString("#05524#Central Services do not exist on your system or are not accessible.")
                 ModeRestreintTexte.Text = mvarResObj.GetString("#01010#The Wizard failed to connect to the PCX. This PCX name or IP address is not valid.")
-            Case 4
+            Case STEP_DEFAULT_PASSWORD
                 txtNewPassword.Focus()
-            Case 5
+            Case STEP_PROFILE
                 SetYourInformation()
                 Profile.Text = mvarResObj.GetString("#01049#Select your application profile : ")
-                If nDirection = 2 Then
+                If nDirection = DIR_NEXT Then
                     ' Profile values other than 0 to 3 leave all options as they are.
                     If CDbl(mvarProfile) = 0 Then
                         _OptionProfile_0.Checked = True
@@ -569,8 +567,8 @@ ERR_PROC:
 
                 End If
 
-            Case 1
-                If nDirection = 2 Then
+            Case STEP_IP
+                If nDirection = DIR_NEXT Then
 
                     If mvarCSTAIPAdd <> vbNullString Then
                         txtIPAddress.Text = mvarCSTAIPAdd
@@ -625,7 +623,7 @@ ERR_PROC:
                 '---------------------------------------
                 ' Load the phone set information
                 '---------------------------------------
-            Case 3
+            Case STEP_PHONE_NUMBER
                 strTmpIP = ReadLoginPhone(cmbPhoneNumber.Text)
 
                 ' A login matched from the combo text wins; otherwise the last stored login is
@@ -641,8 +639,8 @@ ERR_PROC:
                 Else
                     txtPhonePassword.Focus()
                 End If
-            Case 6
-                If nDirection = 2 Then
+            Case STEP_DIALING_PROPERTIES
+                If nDirection = DIR_NEXT Then
 
                     DialingProperties.Text = mvarResObj.GetString("#01054#The window displays the Dialing properties. Please verify the following :")
                     AreaCode.Text = mvarResObj.GetString("#01050#Area Code : ")
@@ -661,8 +659,7 @@ ERR_PROC:
                     Appname = oRegObj.AppName
                     strTmp = oRegObj.Company
                     oRegObj.Company = "Microsoft"
-                    ' &H80000002 = HKEY_LOCAL_MACHINE
-                    strTmp0 = oRegObj.GetSettingLongFromHKey(&H80000002, "Windows", "CurrentVersion\Telephony\Locations", "CurrentID", "0")
+                    strTmp0 = oRegObj.GetSettingLongFromHKey(HKEY_LOCAL_MACHINE, "Windows", "CurrentVersion\Telephony\Locations", "CurrentID", "0")
                     oRegObj.AppName = Appname
                     oRegObj.Company = strTmp
 
@@ -706,7 +703,7 @@ ERR_PROC:
                         lbprefixepbx.Text = ""
                     End If
                 End If
-            Case 7
+            Case STEP_FINISH
                 SetLabel(Me.lbfinishsettings, False)
                 mbFinishOK = True
         End Select
@@ -715,21 +712,21 @@ ERR_PROC:
         ' mnCurStep is updated only after this block.
         If mnCurStep <> nstep Then
             Select Case mnCurStep
-                Case 0
+                Case STEP_INTRO
                     fraStepIntro.Visible = False
-                Case 1
+                Case STEP_IP
                     fraStepIP.Visible = False
-                Case 2
+                Case STEP_BAD_IP
                     fraStepBadIP.Visible = False
-                Case 3
+                Case STEP_PHONE_NUMBER
                     fraStepPhoneNumber.Visible = False
-                Case 4
+                Case STEP_DEFAULT_PASSWORD
                     fraStepDefaultPassword.Visible = False
-                Case 5
+                Case STEP_PROFILE
                     fraStepProfile.Visible = False
-                Case 6
+                Case STEP_DIALING_PROPERTIES
                     fraStepDialingProperties.Visible = False
-                Case 7
+                Case STEP_FINISH
                     fraStepFinish.Visible = False
             End Select
         End If
@@ -770,15 +767,15 @@ ERR_PROC:
         cmdNavFinish.Enabled = False
 
         Select Case nstep
-            Case 0
+            Case STEP_INTRO
                 ' set cmdnavback to false so that the user is not confused because
                 ' the intro page has no back key
                 cmdNavBack.Enabled = False
-            Case 2
+            Case STEP_BAD_IP
                 ' set cmdnav next to false so that the user review is not forwarded if
                 ' the IP address is not filled
                 cmdNavNext.Enabled = False
-            Case 7
+            Case STEP_FINISH
                 ' set cmdnav next to false so that the user can go back or finish the
                 ' wizard at the last step
                 cmdNavNext.Enabled = False
@@ -787,14 +784,14 @@ ERR_PROC:
         End Select
 
         '' Enable FINISH navigation from the profile step on
-        If nstep >= 5 Then
+        If nstep >= STEP_PROFILE Then
             cmdNavFinish.Enabled = True
         End If
 
         '' If the current step is the last one consider pressing
         '' "Enter" key as launching the Finish event, otherwise
         '' as going to the next step
-        If nstep = 7 Then
+        If nstep = STEP_FINISH Then
             AcceptButton = cmdNavFinish
         Else
             AcceptButton = cmdNavNext

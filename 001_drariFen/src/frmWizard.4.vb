@@ -35,9 +35,9 @@ Partial Friend Class frmWizard
         bIpKeyFound = False
 
         ' Check previous value of Preferred Line stored in registry
-        sFoundValue = oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCDial", "Preference", "Preferred Line", "")
+        sFoundValue = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCDial", "Preference", "Preferred Line", "")
         If Len(sFoundValue) = 0 Then
-            sFoundValue = oRegObj.GetSettingFromHKey(&H80000002, "4902\AOCDial", "Preference", "Preferred Line", "")
+            sFoundValue = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902\AOCDial", "Preference", "Preferred Line", "")
             If Len(sFoundValue) <> 0 Then bIpKey_HKLM = True
         Else
             bIpKey_HKCU = True
@@ -49,13 +49,13 @@ Partial Friend Class frmWizard
             sFoundValue = getNumberFromPreferredLine(sFoundValue)
 
             If bIpKey_HKCU Then
-                hKEY = &H80000001
+                hKEY = HKEY_CURRENT_USER
                 skey2check = "Software\Lormevan\TSpi_CSTA\PreferredEDNs"
                 ' The return value is ignored; an empty colKeys simply skips the search.
                 If GetSubKeys(hKEY, skey2check, colKeys, "", "") Then
                 End If
             Else
-                hKEY = &H80000002
+                hKEY = HKEY_LOCAL_MACHINE
                 skey2check = "Software\Lormevan\TSpi_CSTA\PreferredEDNs"
                 If GetSubKeys(hKEY, skey2check, colKeys, "", "") Then
                 End If
@@ -66,9 +66,9 @@ Partial Friend Class frmWizard
                     sKey = colKeys.Item(nCounter)
                     If sKey = sFoundValue Then
                         If (bIpKey_HKCU) Then
-                            sIPKeyValue = oRegObj.GetSettingFromHKey(&H80000001, "TSpi_CSTA\PreferredEDNs", sKey, "IPKey", "")
+                            sIPKeyValue = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "TSpi_CSTA\PreferredEDNs", sKey, "IPKey", "")
                         Else
-                            sIPKeyValue = oRegObj.GetSettingFromHKey(&H80000002, "TSpi_CSTA\PreferredEDNs", sKey, "IPKey", "")
+                            sIPKeyValue = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "TSpi_CSTA\PreferredEDNs", sKey, "IPKey", "")
                         End If
                         If Len(Trim$(sIPKeyValue)) > 0 Then bIpKeyFound = True
                         Exit For
@@ -117,10 +117,10 @@ Partial Friend Class frmWizard
 
         bReturn = False
 
-        sEdnIP = oRegObj.GetSettingFromHKey(&H80000001, "4902\DrariFen", "Settings", "EdnIP", "")
+        sEdnIP = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\DrariFen", "Settings", "EdnIP", "")
         If Len(Trim(sEdnIP)) > 0 Then
 
-            sLine = oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCDial", "Preference", "Preferred Line", "")
+            sLine = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCDial", "Preference", "Preferred Line", "")
             If Len(Trim(sLine)) > 0 Then
                 ' This is a substring match, not equality. Any preferred line whose text contains
                 ' the EdnIP value counts as IP, e.g. "12" matches a line ending in "5123".
@@ -175,7 +175,7 @@ Partial Friend Class frmWizard
         Dim CsTA_Wan_Add As String = String.Empty
 
         sDspIsdn = mvarPhoneResObj.GetString("#05537#:") & " "
-        sLine = oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "Settings", "PhoneMode", "")
+        sLine = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "PhoneMode", "")
 
         ' Only profiles 0 to 3 fill the profile text; any other value leaves it empty.
         If mvarProfile >= 0 Then
@@ -197,19 +197,19 @@ Partial Friend Class frmWizard
             ' bIntro True shows what is saved in the registry. False shows the values entered in
             ' the wizard.
             If bIntro = True Then
-                CsTA_Lan_Add = Trim(oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "EasySwitching", "LAN_IP", ""))
+                CsTA_Lan_Add = Trim(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "EasySwitching", "LAN_IP", ""))
                 ' EasySwitching LAN_IP takes precedence; CSIpAddress is used only when it is
                 ' blank.
                 If CsTA_Lan_Add.Length = 0 Then
-                    CsTA_Lan_Add = Trim(oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "Settings", "CSIpAddress", ""))
+                    CsTA_Lan_Add = Trim(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSIpAddress", ""))
                 End If
                 ' Removes NUL characters that may come back with the registry string.
                 CsTA_Lan_Add = Replace(CsTA_Lan_Add, Chr(0), "")
-                CsTA_Wan_Add = Trim(oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "EasySwitching", "WAN_IP", ""))
+                CsTA_Wan_Add = Trim(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "EasySwitching", "WAN_IP", ""))
                 CsTA_Wan_Add = Replace(CsTA_Wan_Add, Chr(0), "")
                 ' Val gives 0 for a missing or non-numeric value, so no VoIP board address is read
                 ' then.
-                PIMphonyType = CInt(Val(oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCPhone", "Settings", "CSUserPIMphonyType", "")))
+                PIMphonyType = CInt(Val(oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSUserPIMphonyType", "")))
                 If PIMphonyType = 1 Then
                     sAdresseIPvb = Me.GetSettingFromRegCUFirst("TSpi_CSTA", "Provider", "IpAddress", "")
                     sAdresseIPvb = Replace(sAdresseIPvb, Chr(0), "")
@@ -257,7 +257,7 @@ Partial Friend Class frmWizard
         sEntreprisePhone = "  " & LTrim(mvarResObj.GetString("#01023#Profile")) & sDspIsdn & sEntreprisePhone & vbNewLine
 
         ' Missing install values leave gaps, e.g. "   Build " with nothing after it.
-        sDspHead = "  " & oRegObj.GetSettingFromHKey(&H80000002, "4902", "Install", "4902ShortName", "") & " " & oRegObj.GetSettingFromHKey(&H80000002, "4902", "Install", "Version", "") & " Build " & oRegObj.GetSettingFromHKey(&H80000002, "4902", "Install", "Build", "") & vbNewLine
+        sDspHead = "  " & oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "4902ShortName", "") & " " & oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "Version", "") & " Build " & oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "Build", "") & vbNewLine
         With lb
             ' This order fixes the layout: header, servers, phone, profile, then dialling codes.
             .Text = sDspHead & sAdresseIP1 & sAdresseIP2 & sAdresseIPvb & sProfilPhone & sEntreprisePhone & sAreaCodePhone & sCountryPhone & sExternalAccess & sLongDistance & sPbxPrefixe
@@ -266,7 +266,7 @@ Partial Friend Class frmWizard
 
     ' Returns CCC stored into registry
     Public Function GetCCC() As String
-        GetCCC = oRegObj.GetSettingFromHKey(&H80000002, "4902", "Install", "CCC", "")
+        GetCCC = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "CCC", "")
         If GetCCC.Length = 0 Then GetCCC = "ThirdCSTALAN"
     End Function
 
@@ -276,11 +276,11 @@ Partial Friend Class frmWizard
         Dim sSettingsValue As String
 
         ' An empty string counts as missing; HKLM is read only when HKCU gives nothing.
-        sSettingsValue = oRegObj.GetSettingFromHKey(&H80000001, AppName, Section, skey, defaultvalue)
+        sSettingsValue = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, AppName, Section, skey, defaultvalue)
         If Len(sSettingsValue) > 0 Then
             GetSettingFromRegCUFirst = sSettingsValue
         Else
-            sSettingsValue = oRegObj.GetSettingFromHKey(&H80000002, AppName, Section, skey, defaultvalue)
+            sSettingsValue = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, AppName, Section, skey, defaultvalue)
             If Len(sSettingsValue) > 0 Then
                 GetSettingFromRegCUFirst = sSettingsValue
             Else
@@ -295,11 +295,11 @@ Partial Friend Class frmWizard
         Dim sSettingsValue As String
 
         ' Same as GetSettingFromRegCUFirst with the hive order reversed.
-        sSettingsValue = oRegObj.GetSettingFromHKey(&H80000002, AppName, Section, skey, defaultvalue)
+        sSettingsValue = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, AppName, Section, skey, defaultvalue)
         If Len(sSettingsValue) > 0 Then
             GetSettingFromRegLMFirst = sSettingsValue
         Else
-            sSettingsValue = oRegObj.GetSettingFromHKey(&H80000001, AppName, Section, skey, defaultvalue)
+            sSettingsValue = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, AppName, Section, skey, defaultvalue)
             If Len(sSettingsValue) > 0 Then
                 GetSettingFromRegLMFirst = sSettingsValue
             Else
@@ -323,14 +323,14 @@ Partial Friend Class frmWizard
         Dim sUserEDN As String
 
         ' Get the previous IP Edn stored into provider registry entries
-        sCurEDN = oRegObj.GetSettingFromHKey(&H80000002, "TSpi_CSTA", "Provider", "EdnIP", "")
+        sCurEDN = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "TSpi_CSTA", "Provider", "EdnIP", "")
 
 
         ' Runs only when HKLM Provider holds an EdnIP.
         If Len(Trim(sCurEDN)) > 0 Then
             ' If the previous IP EDN exists only delete the IPKEY value which is old
             ' HKLM\Software\Lormevan\TSpi_CSTA\Provider IPKey=dword:00000000
-            RegDeleteOldValue(&H80000002, REG_KEY_IP_PROVIDER, "IPKey")
+            RegDeleteOldValue(HKEY_LOCAL_MACHINE, REG_KEY_IP_PROVIDER, "IPKey")
 
             ' Add Preferred IP Edn keys with "IpKey"
             ' HKCU Or HKLM\Software\Lormevan\TSpi_CSTA\PreferredEDNs\<ip_phone_number>
@@ -339,14 +339,14 @@ Partial Friend Class frmWizard
             ' In admin mode the flag is written only if the entry already exists and the user
             ' passes IsUserAdmin.
             If bAdminMode = True Then
-                If IsKeyExist(&H80000002, subkey, "") Then
-                    If IsUserAdmin(&H80000002, "TSpi_CSTA", "") = True Then
-                        SetRegValue(&H80000002, subkey, "IPKey", "1")
+                If IsKeyExist(HKEY_LOCAL_MACHINE, subkey, "") Then
+                    If IsUserAdmin(HKEY_LOCAL_MACHINE, "TSpi_CSTA", "") = True Then
+                        SetRegValue(HKEY_LOCAL_MACHINE, subkey, "IPKey", "1")
                     End If
                 End If
             Else
-                If IsKeyExist(&H80000001, subkey, "") Then
-                    SetRegValue(&H80000001, subkey, "IPKey", "1")
+                If IsKeyExist(HKEY_CURRENT_USER, subkey, "") Then
+                    SetRegValue(HKEY_CURRENT_USER, subkey, "IPKey", "1")
                 End If
             End If
         End If
@@ -355,9 +355,9 @@ Partial Friend Class frmWizard
             ' This code aims at updating registry in user env.
             ' in order to keep configuration information.
 
-            If IsKeyExist(&H80000001, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", "") = False Then
+            If IsKeyExist(HKEY_CURRENT_USER, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", "") = False Then
 
-                CreateNewKey(&H80000001, "Software\Lormevan\TSpi_CSTA\PreferredEDNs")
+                CreateNewKey(HKEY_CURRENT_USER, "Software\Lormevan\TSpi_CSTA\PreferredEDNs")
 
                 ' sValue counts the entries copied into HKCU, kept as a string. The saved
                 ' preferred line counts toward the limit of two.
@@ -365,11 +365,11 @@ Partial Friend Class frmWizard
 
                 ' Add the past preferred EDN to the preferred EDNs list
                 ' if this one exists then add it to the HKCU part instead of the HKLM part.
-                sSavedEDN = oRegObj.GetSettingFromHKey(&H80000001, "4902\AOCDial", _
+                sSavedEDN = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCDial", _
                                                        "Preference", "Preferred Line", "")
                 If Strings.Left(sSavedEDN, 10) = LORMEVAN_PHONE_ID Then
                     sSavedEDN = getNumberFromPreferredLine(sSavedEDN)
-                    sIPKeyValue = oRegObj.GetSettingFromHKey(&H80000002, "TSpi_CSTA\PreferredEDNs", _
+                    sIPKeyValue = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "TSpi_CSTA\PreferredEDNs", _
                                                              sSavedEDN, "IPKey", "")
                     If Len(Trim$(sIPKeyValue)) > 0 Then
                         AddPreferredEDNKey("Software\Lormevan\TSpi_CSTA\PreferredEDNs\" & sSavedEDN, True)
@@ -380,7 +380,7 @@ Partial Friend Class frmWizard
                 End If
 
                 ' Get all keys and subkeys under HKLM PreferredEDNs key
-                If GetSubKeys(&H80000002, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys, sSavedEDN, "") Then
+                If GetSubKeys(HKEY_LOCAL_MACHINE, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys, sSavedEDN, "") Then
                     '
                     ' Copy all last IP EDN preferred EDNs set in the HKLM part
                     ' into the HKCU part (max count allowed = 2)
@@ -390,7 +390,7 @@ Partial Friend Class frmWizard
                         ' Once two entries are copied, the loop keeps running but adds nothing
                         ' more.
                         If CDbl(sValue) < 2 Then
-                            sIPKeyValue = oRegObj.GetSettingFromHKey(&H80000002, "TSpi_CSTA\PreferredEDNs", _
+                            sIPKeyValue = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "TSpi_CSTA\PreferredEDNs", _
                                                                      sLine, "IPKey", "")
 
                             If Len(Trim$(sIPKeyValue)) > 0 Then
@@ -409,12 +409,12 @@ Partial Friend Class frmWizard
 
             ' The HKCU Provider key is created once. EdnIP is copied into it only when HKLM had
             ' one and HKCU has none.
-            If IsKeyExist(&H80000001, REG_KEY_IP_PROVIDER, "") = False Then
-                CreateNewKey(&H80000001, REG_KEY_IP_PROVIDER)
+            If IsKeyExist(HKEY_CURRENT_USER, REG_KEY_IP_PROVIDER, "") = False Then
+                CreateNewKey(HKEY_CURRENT_USER, REG_KEY_IP_PROVIDER)
                 If Len(Trim$(sCurEDN)) > 0 Then
-                    sUserEDN = oRegObj.GetSettingFromHKey(&H80000001, "TSpi_CSTA", "Provider", "EdnIP", "")
+                    sUserEDN = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "TSpi_CSTA", "Provider", "EdnIP", "")
                     If Len(Trim$(sUserEDN)) = 0 Then
-                        oRegObj.SaveSettingToHKey(&H80000001, "TSpi_CSTA", "Provider", "EdnIP", sCurEDN)
+                        oRegObj.SaveSettingToHKey(HKEY_CURRENT_USER, "TSpi_CSTA", "Provider", "EdnIP", sCurEDN)
                     End If
                 End If
             End If
@@ -427,11 +427,11 @@ Partial Friend Class frmWizard
     ''' </summary>
     Private Sub UpdateProviderIPEDN(ByRef edn As String)
         If bAdminMode = True Then
-            If IsUserAdmin(&H80000002, "TSpi_CSTA", "") = True Then
-                oRegObj.SaveSettingToHKey(&H80000002, "TSpi_CSTA", "Provider", "EdnIP", edn)
+            If IsUserAdmin(HKEY_LOCAL_MACHINE, "TSpi_CSTA", "") = True Then
+                oRegObj.SaveSettingToHKey(HKEY_LOCAL_MACHINE, "TSpi_CSTA", "Provider", "EdnIP", edn)
             End If
         Else
-            oRegObj.SaveSettingToHKey(&H80000001, "TSpi_CSTA", "Provider", "EdnIP", edn)
+            oRegObj.SaveSettingToHKey(HKEY_CURRENT_USER, "TSpi_CSTA", "Provider", "EdnIP", edn)
         End If
     End Sub
 
@@ -447,26 +447,26 @@ Partial Friend Class frmWizard
         Dim bIPKeySaved As Boolean
 
         If bAdminMode = True Then
-            If IsUserAdmin(&H80000002, "TSpi_CSTA", "") = True Then
-                CreateNewKey(&H80000002, SubKey)
+            If IsUserAdmin(HKEY_LOCAL_MACHINE, "TSpi_CSTA", "") = True Then
+                CreateNewKey(HKEY_LOCAL_MACHINE, SubKey)
                 If bIPKey = True Then
-                    SetRegValue(&H80000002, SubKey, "IPKey", "1")
+                    SetRegValue(HKEY_LOCAL_MACHINE, SubKey, "IPKey", "1")
                 Else
-                    RegDeleteOldValue(&H80000002, SubKey, "IPKey")
+                    RegDeleteOldValue(HKEY_LOCAL_MACHINE, SubKey, "IPKey")
                 End If
             End If
         Else
-            CreateNewKey(&H80000001, SubKey)
+            CreateNewKey(HKEY_CURRENT_USER, SubKey)
             If bIPKey = True Then
-                SetRegValue(&H80000001, SubKey, "IPKey", "1")
+                SetRegValue(HKEY_CURRENT_USER, SubKey, "IPKey", "1")
             Else
-                RegDeleteOldValue(&H80000001, SubKey, "IPKey")
+                RegDeleteOldValue(HKEY_CURRENT_USER, SubKey, "IPKey")
             End If
             ' Update Pbx Ednkey which contains the IpKey + EDN value
-            If GetFullSubKeys(&H80000001, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys, "") Then
+            If GetFullSubKeys(HKEY_CURRENT_USER, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys, "") Then
             End If
             If colKeys.Count = 1 Then
-                CreateNewKey(&H80000001, "Software\Lormevan\TSpi_CSTA\PreferredEDNs\RTYUE")
+                CreateNewKey(HKEY_CURRENT_USER, "Software\Lormevan\TSpi_CSTA\PreferredEDNs\RTYUE")
             End If
         End If
 
@@ -488,30 +488,30 @@ Partial Friend Class frmWizard
             '
             ' Work on HKLM part
             ' 
-            sLast_Edn = GetLastEdnUsed(&H80000002, sNewEdn, bIPKey)
+            sLast_Edn = GetLastEdnUsed(HKEY_LOCAL_MACHINE, sNewEdn, bIPKey)
 
             ' An empty result falls back to GetLastLastEdnUsed.
             If Len(sLast_Edn) = 0 Then
-                sLast_Edn = GetLastLastEdnUsed(&H80000002, sNewEdn, bIPKey)
+                sLast_Edn = GetLastLastEdnUsed(HKEY_LOCAL_MACHINE, sNewEdn, bIPKey)
             End If
 
-            If GetSubKeys(&H80000002, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys, "", "") Then
+            If GetSubKeys(HKEY_LOCAL_MACHINE, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys, "", "") Then
                 For nCounter = 1 To colKeys.Count
                     sLine = colKeys.Item(nCounter)
 
                     ' sNewEdn is never deleted here; it is (re)created at the end.
                     If sLine <> sNewEdn Then
                         If sLine = sLast_Edn Then
-                            sValue = oRegObj.GetSettingFromHKey(&H80000002, "TSpi_CSTA\PreferredEDNs", sLine, "IPKey", "")
+                            sValue = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "TSpi_CSTA\PreferredEDNs", sLine, "IPKey", "")
                             If Len(Trim$(sValue)) > 0 Then
                                 UpdateProviderIPEDN(sLine)
                             End If
                         Else
-                            sValue = oRegObj.GetSettingFromHKey(&H80000002, "TSpi_CSTA\PreferredEDNs", colKeys.Item(nCounter), "IPKey", "")
+                            sValue = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "TSpi_CSTA\PreferredEDNs", colKeys.Item(nCounter), "IPKey", "")
                             If Len(Trim$(sValue)) > 0 Then
-                                oRegObj.DeleteKey(&H80000002, "TSpi_CSTA", "Provider", "EdnIP")
+                                oRegObj.DeleteKey(HKEY_LOCAL_MACHINE, "TSpi_CSTA", "Provider", "EdnIP")
                             End If
-                            RegDeleteOldKey(&H80000002, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys.Item(nCounter))
+                            RegDeleteOldKey(HKEY_LOCAL_MACHINE, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys.Item(nCounter))
                         End If
                     End If
                 Next
@@ -520,27 +520,27 @@ Partial Friend Class frmWizard
             '
             ' Work on HKCU part
             '            
-            sLast_Edn = GetLastEdnUsed(&H80000001, sNewEdn, bIPKey)
+            sLast_Edn = GetLastEdnUsed(HKEY_CURRENT_USER, sNewEdn, bIPKey)
 
             If Len(sLast_Edn) = 0 Then
-                sLast_Edn = GetLastLastEdnUsed(&H80000001, sNewEdn, bIPKey)
+                sLast_Edn = GetLastLastEdnUsed(HKEY_CURRENT_USER, sNewEdn, bIPKey)
             End If
 
-            If GetSubKeys(&H80000001, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys, "", "") Then
+            If GetSubKeys(HKEY_CURRENT_USER, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", colKeys, "", "") Then
                 For nCounter = 1 To colKeys.Count
                     sLine = colKeys.Item(nCounter)
                     If sLine <> sNewEdn Then
                         If sLine = sLast_Edn Then
-                            sValue = oRegObj.GetSettingFromHKey(&H80000001, "TSpi_CSTA\PreferredEDNs", sLine, "IPKey", "")
+                            sValue = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "TSpi_CSTA\PreferredEDNs", sLine, "IPKey", "")
                             If Len(Trim$(sValue)) > 0 Then
                                 UpdateProviderIPEDN(sLine)
                             End If
                         Else
-                            sValue = oRegObj.GetSettingFromHKey(&H80000001, "TSpi_CSTA\PreferredEDNs", sLine, "IPKey", "")
+                            sValue = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "TSpi_CSTA\PreferredEDNs", sLine, "IPKey", "")
                             If Len(Trim$(sValue)) > 0 Then
-                                oRegObj.DeleteKey(&H80000001, "TSpi_CSTA", "Provider", "EdnIP")
+                                oRegObj.DeleteKey(HKEY_CURRENT_USER, "TSpi_CSTA", "Provider", "EdnIP")
                             End If
-                            RegDeleteOldKey(&H80000001, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", sLine)
+                            RegDeleteOldKey(HKEY_CURRENT_USER, "Software\Lormevan\TSpi_CSTA\PreferredEDNs", sLine)
                         End If
                     End If
                 Next

@@ -37,10 +37,9 @@ Partial Friend Class frmWizard
 			sAppName = oRegObj.AppName
 			sAppCompany = oRegObj.Company
 			' Company is switched only for the next read and restored on the two lines after it;
-			' every later oRegObj call relies on the saved AppName and Company. &H80000002 is
-			' HKEY_LOCAL_MACHINE.
+			' every later oRegObj call relies on the saved AppName and Company.
 			oRegObj.Company = "Microsoft"
-			strCurrentID = CStr(oRegObj.GetSettingLongFromHKey(&H80000002, "Windows", "CurrentVersion\Telephony\Locations", "CurrentID", "0"))
+			strCurrentID = CStr(oRegObj.GetSettingLongFromHKey(HKEY_LOCAL_MACHINE, "Windows", "CurrentVersion\Telephony\Locations", "CurrentID", "0"))
 			oRegObj.AppName = sAppName
 			oRegObj.Company = sAppCompany
 			
@@ -52,10 +51,10 @@ Partial Friend Class frmWizard
 				ConfigProvider()
 			End If
 			If mvarCCC = "ThirdCSTALAN" Then
-				' -2147483647 is &H80000001, HKEY_CURRENT_USER, the same hive the copy below
+				' HKEY_CURRENT_USER is the same hive the copy below
 				' writes to. The machine-wide ProviderID is copied only when the user value is
 				' blank, so an existing user value is never overwritten.
-				sPreviousCCC = oRegObj.GetSettingFromHKey(-2147483647, "4902\AOCDial", "Preference", "Permanent ProviderID", "")
+				sPreviousCCC = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCDial", "Preference", "Permanent ProviderID", "")
 				If Len(Trim(sPreviousCCC)) <= 0 Then
 					sPreviousCCC = oRegObj.GetSettingFromHKey(HKEY_LOCAL_MACHINE, "4902", "Install", "Permanent ProviderID", "")
 					If Len(Trim(sPreviousCCC)) > 0 Then
@@ -340,7 +339,7 @@ Partial Friend Class frmWizard
 			cmdNavNext.Enabled = True
 			' Finish is enabled only on a wizard that was configured before, and never on steps 0,
 			' 1 or 11.
-			If mvarbIsWizConfigured And mnCurStep <> 11 And mnCurStep <> 1 And mnCurStep <> 0 Then
+			If mvarbIsWizConfigured And mnCurStep <> 11 And mnCurStep <> STEP_IP And mnCurStep <> STEP_INTRO Then
 				cmdNavFinish.Enabled = True
 			End If
 		Else

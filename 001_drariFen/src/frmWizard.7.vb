@@ -42,16 +42,16 @@ Partial Friend Class frmWizard
         Dim CSIP As String
 		
 		txtIPAddress.Items.Clear()
-        ' &H80000001 is HKEY_CURRENT_USER. CSIpAddress is the fallback when no LAN_IP is stored.
+        ' CSIpAddress is the fallback when no LAN_IP is stored.
         CSIP = oRegObj.GetSettingFromHKey( _
-                &H80000001, _
+                HKEY_CURRENT_USER, _
                 "4902\AOCPhone", _
                 "Settings", _
                 "CSIpAddress", _
                 "")
 		
 		strIPAddress(0) = oRegObj.GetSettingFromHKey( _
-                &H80000001, _
+                HKEY_CURRENT_USER, _
                 "4902\AOCPhone", _
                 "EasySwitching", _
                 "LAN_IP", _
@@ -61,7 +61,7 @@ Partial Friend Class frmWizard
         End If
 		
 		strIPAddress(1) = oRegObj.GetSettingFromHKey( _
-                &H80000001, _
+                HKEY_CURRENT_USER, _
                 "4902\AOCPhone", _
                 "EasySwitching", _
                 "WAN_IP", _
@@ -70,7 +70,7 @@ Partial Friend Class frmWizard
         ' The stored text is converted to Boolean at run time. The checkbox is hidden right after,
         ' whatever the value.
         chkEasyLocationSwitch.Checked = oRegObj.GetSettingFromHKey( _
-                &H80000001, _
+                HKEY_CURRENT_USER, _
                 "4902\AOCPhone", _
                 "EasySwitching", _
                 "Active", _
@@ -79,13 +79,13 @@ Partial Friend Class frmWizard
 		
 		' "-1" means no port is stored. The selection handler then leaves the port box unchanged.
 		strEasySwitching_Port(0) = oRegObj.GetSettingFromHKey( _
-                &H80000001, _
+                HKEY_CURRENT_USER, _
                 "4902\AOCPhone", _
                 "EasySwitching", _
                 "LAN_Port", _
                 "-1")
 		strEasySwitching_Port(1) = oRegObj.GetSettingFromHKey( _
-                &H80000001, _
+                HKEY_CURRENT_USER, _
                 "4902\AOCPhone", _
                 "EasySwitching", _
                 "WAN_Port", _
@@ -93,13 +93,13 @@ Partial Friend Class frmWizard
 		
 		' Secure mode defaults to off for LAN and on for WAN.
 		strEasySwitching_Secure(0) = oRegObj.GetSettingFromHKey( _
-                &H80000001, _
+                HKEY_CURRENT_USER, _
                 "4902\AOCPhone", _
                 "EasySwitching", _
                 "LAN_Secure", _
                 "0")
 		strEasySwitching_Secure(1) = oRegObj.GetSettingFromHKey( _
-                &H80000001, _
+                HKEY_CURRENT_USER, _
                 "4902\AOCPhone", _
                 "EasySwitching", _
                 "WAN_Secure", _

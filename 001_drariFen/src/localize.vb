@@ -67,9 +67,9 @@ Module localize
 
         On Error GoTo PROC_ERR
 
-        ' &H80000001 is HKEY_CURRENT_USER. The company part of the path comes from the executing
+        ' The company part of the path comes from the executing
         ' assembly's CompanyName, so changing that metadata moves the key.
-        sLanguage = Trim(mLibApi32.GetKeyValue(&H80000001, "Software\" & FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).CompanyName & "\4902\AOCPhone\Settings", LANG_VALUE))
+        sLanguage = Trim(mLibApi32.GetKeyValue(HKEY_CURRENT_USER, "Software\" & FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).CompanyName & "\4902\AOCPhone\Settings", LANG_VALUE))
         lLanguage = Val(sLanguage)
         GetChartset = 0
 

@@ -116,7 +116,7 @@ Module mLibApi32
         Dim retval As String
         retval = String.Empty
         ' KeyRoot goes straight to RegOpenKeyEx, so it must be a Win32 root handle value such as
-        ' &H80000001.
+        ' HKEY_CURRENT_USER.
         lReg = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_READ, hKey)
 
         If lReg <> ERROR_SUCCESS Then

@@ -56,7 +56,7 @@ Partial Friend Class frmWizard
 					RetVal = 1
 				Else
 					'Phone is not OTC
-					oCentralServices.Mode = cCentralServices.CS_GUADUATEDMODE
+					oCentralServices.Mode = cCentralServices.CS_GRADUATEDMODE
 				End If
 			Else
 				' Without a session id from an earlier login, nothing can be read yet, so 3 is
@@ -179,7 +179,7 @@ Partial Friend Class frmWizard
 				SetInfoByCS = 1 'failes
 				Exit Function
 			End If
-		ElseIf oCentralServices.Mode = cCentralServices.CS_GUADUATEDMODE Then
+		ElseIf oCentralServices.Mode = cCentralServices.CS_GRADUATEDMODE Then
 			myUseCS.RegValueData = "0"
 
 			SetInfoByCS = 2 'phone told us that is not OTS
@@ -301,7 +301,7 @@ WError:
 		'In case of RSPI set and OTS , Get the IP address from PIMphony/CS
 		If Me.chkWithoutCS.Checked = True Then
 			'If the user is not using CS then move to PhoneForm.
-			oCentralServices.Mode = cCentralServices.CS_GUADUATEDMODE 'AOC 6 will not contact CS after he login the user.
+			oCentralServices.Mode = cCentralServices.CS_GRADUATEDMODE 'AOC 6 will not contact CS after he login the user.
 			LoginCS = 3 'User is not using CS so jump to phone form
 			Exit Function
 		End If

@@ -91,7 +91,7 @@ Module SubMain
         Dim bFirstTime As Boolean
         Dim sEDN As String
         Dim iRetVal As Integer ' only to get back results
-        Dim sXle As String  ' to second-test newWiz flag
+        Dim sEntryName As String  ' the entry of the ini file being read
         Dim sPortNum As String 'phone number of select station
         Dim bIsKeyExist As Boolean
         Dim result As Boolean
@@ -251,13 +251,13 @@ Module SubMain
 
                             ' Read the Ldap.Host name
                             sProvName = SESSION_LDAP
-                            sXle = ENTRY_HOST
+                            sEntryName = ENTRY_HOST
                             sCmdLine = ""
 
                             ' The default is an empty string, so a missing key returns 0 and the
                             ' field is left as it was. The buffer holds 50 characters including
                             ' the terminating null, so longer values are cut to 49.
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 ' Mid with lLength takes only the newly copied characters.
@@ -273,10 +273,10 @@ Module SubMain
 
                             ' Read the Ldap.Base name
                             sProvName = SESSION_LDAP
-                            sXle = ENTRY_BASE
+                            sEntryName = ENTRY_BASE
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 frmWizard.DefInstance.mvarLdapBase = Trim(Mid(strBuffer, 1, lLength))
@@ -288,10 +288,10 @@ Module SubMain
 
                             ' Read the Ldap.Port name
                             sProvName = SESSION_LDAP
-                            sXle = ENTRY_PORT
+                            sEntryName = ENTRY_PORT
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 frmWizard.DefInstance.mvarLdapPort = Trim(Mid(strBuffer, 1, lLength))
@@ -303,10 +303,10 @@ Module SubMain
 
                             ' Read the Ldap.Login name
                             sProvName = SESSION_LDAP
-                            sXle = ENTRY_LOGIN
+                            sEntryName = ENTRY_LOGIN
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 frmWizard.DefInstance.mvarLdapLogin = Trim(Mid(strBuffer, 1, lLength))
@@ -318,10 +318,10 @@ Module SubMain
 
                             ' Read the Ldap.Password name
                             sProvName = SESSION_LDAP
-                            sXle = ENTRY_PASSWORD
+                            sEntryName = ENTRY_PASSWORD
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 frmWizard.DefInstance.mvarLdapPassword = Trim(Mid(strBuffer, 1, lLength))
@@ -333,10 +333,10 @@ Module SubMain
 
                             ' Read the Ldap.Show_path name
                             sProvName = SESSION_LDAP
-                            sXle = ENTRY_SHOW_PATH
+                            sEntryName = ENTRY_SHOW_PATH
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 frmWizard.DefInstance.mvarLdapShowPath = Trim(Mid(strBuffer, 1, lLength))
@@ -348,10 +348,10 @@ Module SubMain
 
                             ' Read the Ldap.Show_Application name
                             sProvName = SESSION_LDAP
-                            sXle = ENTRY_SHOW_APPLICATION
+                            sEntryName = ENTRY_SHOW_APPLICATION
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 frmWizard.DefInstance.mvarLdapShowApplication = Trim(Mid(strBuffer, 1, lLength))
@@ -366,10 +366,10 @@ Module SubMain
 
                             ' Read the Host name
                             sProvName = SESSION_ADDRESS
-                            sXle = ENTRY_HOSTNAME
+                            sEntryName = ENTRY_HOSTNAME
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 frmWizard.DefInstance.mvarCSTAIPAdd = Trim(Mid(strBuffer, 1, lLength))
@@ -385,10 +385,10 @@ Module SubMain
 
                             ' Read the Edn name
                             sProvName = SESSION_PIMPHONY
-                            sXle = ENTRY_EDN
+                            sEntryName = ENTRY_EDN
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             ' When an EDN is present, the phone number is also stored in the
                             ' registry as CSLogin right away.
@@ -408,9 +408,9 @@ Module SubMain
 
                             ' Read the VOIP name
                             sProvName = SESSION_ADDRESS
-                            sXle = ENTRY_VOIP
+                            sEntryName = ENTRY_VOIP
                             sCmdLine = ""
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             ' This block must stay after the EDN read. A VoIP address clears the
                             ' phone number taken from the EDN, although CSLogin has already been
@@ -428,10 +428,10 @@ Module SubMain
 
                             ' Read the Profile name
                             sProvName = SESSION_PIMPHONY
-                            sXle = ENTRY_PROFILE
+                            sEntryName = ENTRY_PROFILE
                             sCmdLine = ""
 
-                            lLength = GetPrivateProfileString(sProvName, sXle, sCmdLine, strBuffer, Len(strBuffer), sFile)
+                            lLength = GetPrivateProfileString(sProvName, sEntryName, sCmdLine, strBuffer, Len(strBuffer), sFile)
 
                             If lLength Then
                                 ' The Profile is present: put iscatread = 1

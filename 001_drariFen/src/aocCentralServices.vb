@@ -49,7 +49,7 @@ Public Class cCentralServices
 
 
     Public Shared CS_NORMALMODE As Integer = 1
-    Public Shared CS_GUADUATEDMODE As Integer = 2
+    Public Shared CS_GRADUATEDMODE As Integer = 2
 
     Public Shared CS_DEFAULTPORT As String = "8892"
     Public Shared CS_DEFAULTTIMEOUT As Integer = 20000
@@ -317,8 +317,8 @@ Public Class cCentralServices
             ' Val gives 0 for "0", empty or non-numeric text, so the installed version is written
             ' only while the wizard is not yet marked as configured. The current version below is
             ' written every time.
-            Dim b2 As Boolean = (Val(Trim(myreg.GetSettingFromHKey(HKEY_CURRENT_USER, "4902", "Install", "IsWizConfigured", False))) = 0)
-            If (b2) Then
+            Dim bNotConfigured As Boolean = (Val(Trim(myreg.GetSettingFromHKey(HKEY_CURRENT_USER, "4902", "Install", "IsWizConfigured", False))) = 0)
+            If (bNotConfigured) Then
                 hr = oAocCs.WriteUserPropertyString(CSUserData.PIMPHONY_INSTALLED_VERSION, mystr_build)
             End If
 

@@ -153,7 +153,7 @@ ERR_PROC:
     Private Sub frmWizard_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim oCS As cCSProperty
         Dim pic As Image
-        Dim Str1 As String
+        Dim sPbxNameOrAddress As String
         Dim nErr As Integer
 
         ' With a Call Servers session id the form starts hidden; the interactive branch shows it
@@ -268,12 +268,12 @@ ERR_PROC:
         fraStepDialingProperties.Left = -667
         fraStepFinish.Left = -667
 
-        Str1 = mvarResObj.GetString("#01009#PBX name or IP address")
+        sPbxNameOrAddress = mvarResObj.GetString("#01009#PBX name or IP address")
 
 
         ' LAN is added first and WAN second, giving indexes 0 and 1.
-        cmbLanWanSelect.Items.Add((Str1 & " (LAN)"))
-        cmbLanWanSelect.Items.Add((Str1 & " (WAN)"))
+        cmbLanWanSelect.Items.Add(sPbxNameOrAddress & " (LAN)")
+        cmbLanWanSelect.Items.Add(sPbxNameOrAddress & " (WAN)")
 
         '--------------------------------------
         ' Check the gbRunInteractive flag
@@ -295,7 +295,7 @@ ERR_PROC:
 
             ' Graduated mode is set before connecting and is replaced by normal mode only when
             ' both the connection and the OTS check return 0.
-            oCentralServices.Mode = cCentralServices.CS_GUADUATEDMODE
+            oCentralServices.Mode = cCentralServices.CS_GRADUATEDMODE
 
             ' Do not display an error message
             ' Within an error message box may not be acknowledged
@@ -318,7 +318,7 @@ ERR_PROC:
 
             ' Still being in graduated mode means InitConnection or IsOnOTS returned nonzero. In
             ' that case alerts are turned off, the settings are saved and the wizard closes.
-            If oCentralServices.Mode = cCentralServices.CS_GUADUATEDMODE Then
+            If oCentralServices.Mode = cCentralServices.CS_GRADUATEDMODE Then
                 ' Disable the CS alert popups
                 myUseCS.RegValueData = "0"
                 frmWizard.DefInstance.SaveSettings()

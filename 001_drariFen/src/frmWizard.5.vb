@@ -420,7 +420,7 @@ Partial Friend Class frmWizard
 		Dim lReturn As String
 		
 		lReturn = String.Empty
-		On Error GoTo L1
+		On Error GoTo PROC_ERR
 		
 		strPreferredLineValue = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCDial", "Preference", "Preferred Line", "")
 		'Store only the phone number.
@@ -441,12 +441,12 @@ Partial Friend Class frmWizard
 		Else
 			lReturn = String.Empty
 		End If
-L0: 
+PROC_EXIT: 
 		GetLastEdnUsed = lReturn
 		Exit Function
-L1: 
+PROC_ERR: 
 		LogError("frmWizard.GetLastEdnUsed")
-		Resume L0
+		Resume PROC_EXIT
 	End Function
 	
 	
@@ -464,7 +464,7 @@ L1:
 		
 		lReturn = String.Empty
 		col2 = New Collection
-		On Error GoTo L1
+		On Error GoTo PROC_ERR
 		
 		strPreferredLineValue = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCDial", "Preference", "Preferred Line", "")
 		'Store only the phone number.
@@ -485,12 +485,12 @@ L1:
 				End If
 			Next 
 		End If
-L0: 
+PROC_EXIT: 
 		GetLastLastEdnUsed = lReturn
 		Exit Function
-L1: 
+PROC_ERR: 
 		LogError("frmWizard.GetLastLastEdnUsed")
-		Resume L0
+		Resume PROC_EXIT
 	End Function
 	
 	Private Function GetTAPIRules() As Integer
@@ -616,7 +616,7 @@ L1:
 	End Sub
 	' Called by:  SaveSettings
 	Private Sub SaveCstaIpAdrToReg(ByRef strIPAddess As String)
-		On Error GoTo L0
+		On Error GoTo PROC_EXIT
 		
 		' In admin mode SwitchName goes to the machine hive, but CSIpAddress is always per user.
 		' Errors end the sub silently.
@@ -627,10 +627,10 @@ L1:
 		End If
 		Call oRegObj.SaveSettingToHKey(HKEY_CURRENT_USER, "4902\AOCPhone", "Settings", "CSIpAddress", strIPAddess)
 		
-L0: 
+PROC_EXIT: 
 	End Sub
 	Private Sub SaveVoipIpAdrToReg(ByRef strIPAddess As String)
-		On Error GoTo L0
+		On Error GoTo PROC_EXIT
 		
 		
 		' Any registry error ends the sub without notice.
@@ -639,6 +639,6 @@ L0:
 		Else
 			Call oRegObj.SaveSettingToHKey(HKEY_CURRENT_USER, "TSpi_CSTA", "Provider", "IpAddress", strIPAddess)
 		End If
-L0: 
+PROC_EXIT: 
 	End Sub
 End Class

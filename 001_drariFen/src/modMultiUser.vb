@@ -51,7 +51,7 @@ Module modMultiUser
 	Private Const STILL_ACTIVE As Short = 259
 	Private Const INVALID_HANDLE_VALUE As Short = -1
 	Public Const ERROR_ALREADY_EXISTS As Short = 183
-	Public Const ERROR_ACCESS_DENIED1 As Short = 5
+	Public Const ERROR_ACCESS_DENIED As Short = 5
 	
 	Public Const API_FALSE As Integer = 0
 	
@@ -143,7 +143,7 @@ Module modMultiUser
 	Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Integer) As Integer
 	
 	Public Declare Function GetVersionEx Lib "kernel32"  Alias "GetVersionExA"(ByRef lpVersionInformation As OSVERSIONINFO) As Integer
-	Public Declare Function GetVersionEx1 Lib "kernel32"  Alias "GetVersionExA"(ByRef lpVersionInformation As OSVERSIONINFOEX) As Integer
+	Public Declare Function GetVersionEx Lib "kernel32"  Alias "GetVersionExA"(ByRef lpVersionInformation As OSVERSIONINFOEX) As Integer
 	
 	Public Const VER_SUITE_TERMINAL As Short = 16
 	
@@ -225,15 +225,14 @@ PROC_ERR:
 	Public Function GetUserName() As String
 		Dim sUser_name As String = String.Empty
 		Dim Ret_val As Short
-		Dim local_var As String
-		Dim share_var As String
+		Dim sLocalName As String
+		Dim sBuffer As String
 		
-		local_var = String.Empty
-		share_var = String.Empty
-		share_var = Space(256)
-		Ret_val = WNetGetUser(local_var, share_var, 255)
+		sLocalName = String.Empty
+		sBuffer = Space(256)
+		Ret_val = WNetGetUser(sLocalName, sBuffer, 255)
 		If Ret_val = 0 Then
-			sUser_name = Left(share_var, InStr(share_var, vbNullChar) - 1)
+			sUser_name = Left(sBuffer, InStr(sBuffer, vbNullChar) - 1)
 		End If
 		GetUserName = sUser_name
 	End Function
@@ -335,7 +334,6 @@ PROC_ERR:
 	
 	Public Function PopupFileName() As String
 		Dim intFileHandle As Short
-		Dim dwints() As Integer
 		
 		On Error GoTo PROC_ERR
 		
@@ -349,9 +347,7 @@ PROC_ERR:
 		If Len(Dir(sPopupFileName, FileAttribute.Normal)) = 0 Then
 			intFileHandle = FreeFile
 			FileOpen(intFileHandle, sPopupFileName, OpenMode.Append)
-			ReDim dwints(0)
-			dwints(0) = intFileHandle
-			FileClose(dwints)
+			FileClose(intFileHandle)
 			'Set all Rights to Popup File
 			Call SetFileEveryoneAccess(sPopupFileName)
 		End If
@@ -631,7 +627,7 @@ PROC_ERR:
 		ElseIf osv.dwMajorVersion = 5 Then
 			osvex.dwOSVersionInfoSize = 156
 			osvex.szCSDVersion = Space(128)
-			If GetVersionEx1(osvex) = API_FALSE Then
+			If GetVersionEx(osvex) = API_FALSE Then
 				'Can't use GetVersionEx(extended version information)
 			ElseIf (osvex.wSuiteMask And VER_SUITE_TERMINAL) = VER_SUITE_TERMINAL Then
 				IsTSE = True
@@ -703,7 +699,7 @@ PROC_ERR:
 					End If
 				End If
 			Else
-				If lErr = ERROR_ACCESS_DENIED1 Then
+				If lErr = ERROR_ACCESS_DENIED Then
 					Call CloseHandle(ghMutex)
 					ghMutex = API_FALSE
 					lRet = LNG_MULTIUSER_PREV_INSTANCE_FOUND
@@ -727,7 +723,7 @@ PROC_ERR:
 					ghMutex = API_FALSE
 				End If
 			Else
-				If lErr = ERROR_ACCESS_DENIED1 Then ' Access denied
+				If lErr = ERROR_ACCESS_DENIED Then ' Access denied
 					lRet = LNG_MULTIUSER_TSE_PREV_INSTANCE_FOUND
 					Call CloseHandle(ghMutex)
 					ghMutex = API_FALSE

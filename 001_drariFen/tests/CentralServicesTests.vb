@@ -13,7 +13,7 @@ Public Class CentralServicesTests
                 NextFromAddress(form, False, StandIn.FreePort())
                 Assert.Equal("fraStepBadIP", ShownStep(form))
                 Assert.StartsWith("Central Services do not exist", form.ModeRestreintTitre.Text)
-                Assert.Equal(cCentralServices.CS_GUADUATEDMODE, oCentralServices.Mode)
+                Assert.Equal(cCentralServices.CS_GRADUATEDMODE, oCentralServices.Mode)
             End Sub))
     End Sub
 
@@ -56,7 +56,7 @@ Public Class CentralServicesTests
                     Dim form As frmWizard = frmWizard.DefInstance
                     NextFromAddress(form, False, port)
                     Assert.Equal("fraStepBadIP", ShownStep(form))
-                    Assert.Equal(cCentralServices.CS_GUADUATEDMODE, oCentralServices.Mode)
+                    Assert.Equal(cCentralServices.CS_GRADUATEDMODE, oCentralServices.Mode)
                 End Sub))
         Finally
             listener.Close()

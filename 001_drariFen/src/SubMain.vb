@@ -153,8 +153,7 @@ Module SubMain
                                         ' be launched directly from Start-Run Menu box
                                         bAdminMode = True
                                     Case "-c"
-                                        ' The two tokens after
-                                        ' "-c" are taken as the switch name and the provider IP
+                                        ' The two tokens after "-c" are taken as the switch name and the provider IP
                                         ' address, and a blank or missing token leaves its value unchanged.
                                         If cWizReg.IsUserAdmin(HKEY_LOCAL_MACHINE, "TSpi_CSTA", "") = True Then
                                             If iCmdCount >= i + 1 AndAlso Len(Trim(m_SubArgs(i + 1))) > 0 Then
@@ -203,9 +202,8 @@ Module SubMain
                     ' SetPimConf4-1 is "0" when this user has never passed this step.
                     iCurrentProgId = CInt(cWizReg.GetSetting_Renamed("Install", "SetPimConf4-1", "0"))
                     If iCurrentProgId = 0 Then
-                        ' The restore tool runs only when an
-                        ' earlier configuration exists for this user, and Main waits for it to
-                        ' finish.
+                        ' The restore tool runs only when an earlier configuration exists for this
+                        ' user, and Main waits for it to finish.
                         bIsKeyExist = IsKeyExist(HKEY_CURRENT_USER, "Software\Lormevan\4902\Install", "IsWizConfigured")
                         If bIsKeyExist Then
                             sCmdLine = AppPath() & "\restpimconf4_0.exe"

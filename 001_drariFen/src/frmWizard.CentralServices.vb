@@ -448,8 +448,7 @@ Error_Renamed:
 	Private Sub cmdNavBack_Click(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNavBack.Click
 		On Error GoTo Error_Renamed
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-		' StepStack holds the visited steps, and Back returns to the last one. initStep gets 1 on
-		' Back and 2 on Next.
+		' StepStack holds the visited steps, and Back returns to the last one.
 		Dim ostepID As Short = StepStack.Pop()
 		initStep(ostepID, DIR_BACK)
 		Me.Cursor = System.Windows.Forms.Cursors.Default

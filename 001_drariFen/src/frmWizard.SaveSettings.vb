@@ -51,8 +51,7 @@ Partial Friend Class frmWizard
 				ConfigProvider()
 			End If
 			If mvarCCC = "ThirdCSTALAN" Then
-				' HKEY_CURRENT_USER is the same hive the copy below
-				' writes to. The machine-wide ProviderID is copied only when the user value is
+				' HKEY_CURRENT_USER is the same hive the copy below writes to. The machine-wide ProviderID is copied only when the user value is
 				' blank, so an existing user value is never overwritten.
 				sPreviousCCC = oRegObj.GetSettingFromHKey(HKEY_CURRENT_USER, "4902\AOCDial", "Preference", "Permanent ProviderID", "")
 				If Len(Trim(sPreviousCCC)) <= 0 Then

@@ -483,8 +483,7 @@ ERR_PROC:
 
     ''' <summary>
     ''' Shows the frame for nstep, loads its fields, hides the previous step's frame and updates the
-    ''' buttons. Every call passes 2 for nDirection, and steps 1, 5 and 6 reload their fields only
-    ''' for that value.
+    ''' buttons. Steps 1, 5 and 6 reload their fields only when nDirection is DIR_NEXT.
     ''' </summary>
     Private Sub initStep(ByRef nstep As Short, ByRef nDirection As Short)
         Dim strTmpIP As String

@@ -67,8 +67,8 @@ Module localize
 
         On Error GoTo PROC_ERR
 
-        ' The company part of the path comes from the executing
-        ' assembly's CompanyName, so changing that metadata moves the key.
+        ' The company part of the path comes from the executing assembly's CompanyName, so
+        ' changing that metadata moves the key.
         sLanguage = Trim(mLibApi32.GetKeyValue(HKEY_CURRENT_USER, "Software\" & FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).CompanyName & "\4902\AOCPhone\Settings", LANG_VALUE))
         lLanguage = Val(sLanguage)
         GetChartset = 0

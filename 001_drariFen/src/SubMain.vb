@@ -132,8 +132,7 @@ Module SubMain
                     cWizReg = New CRegSettings
                     ' Passing Nothing makes GetCommandLine use its default of 5, so at most 5
                     ' tokens are examined.
-                    Dim cmdMaxArgs As Object = Nothing
-                    Dim m_SubArgs() As String = GetCommandLine(cmdMaxArgs).Clone
+                    Dim m_SubArgs() As String = GetCommandLine(Nothing).Clone
                     ' Element 0 holds the token count. With no arguments it is 0 and element 1
                     ' holds "nothing", so the loop does not run.
                     Dim iCmdCount As Short = CShort(m_SubArgs(0))

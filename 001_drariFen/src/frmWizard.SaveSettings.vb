@@ -516,7 +516,7 @@ PROC_ERR:
 				' Reading the first address and location is the probe: any exception here marks
 				' the system as TAPI 2.
 				oAddressTranslation = CType(objTapi.Addresses(1), tapi3lib.ITAddressTranslation)
-				viewLocation = CType(CType(oAddressTranslation, tapi3lib.ITAddressTranslation).Locations(1), tapi3lib.ITLocationInfo)
+				viewLocation = CType(oAddressTranslation.Locations(1), tapi3lib.ITLocationInfo)
 			Catch excep As System.Exception
 				SubMain.OutputDebugString("frmWizard - GetTAPIRules: tapi3Flag = True")
 				tapi3Flag = True
